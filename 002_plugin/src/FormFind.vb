@@ -1,9 +1,10 @@
 Imports plugin.FormMain
 Public Class FormFind
     ''' <summary>
-    ''' The caller sets rich and findTxe before showing the form.
+    ''' The caller sets rich and findTxe before showing the form: rich is the RichTextBox to
+    ''' search, or a DrawPlot3D that gets the typed text at the point "x,y" held in findTxe.
     ''' </summary>
-    Public rich As RichTextBox
+    Public rich As Object
     Public findTxe As String
     ''' <summary>
     ''' 1-based position of the last match, as InStr returns; 0 before any search.
@@ -45,6 +46,7 @@ Public Class FormFind
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
+        If TypeOf rich Is DrawPlot3D Then rich.DrawText(findTxe, TextBox1.Text) : Close() : Exit Sub
         Dim start As Integer = index - 1
         Me.findTxe = Trim(TextBox1.Text).ToLower
 

@@ -1083,9 +1083,9 @@ Partial Public Class FormNumber
             If Not MathCalculate(comment, context, name_) Then
                 '如果以上都不是,则加载数据文件内的命令
                 name_ = Application.ExecutablePath     '获取应用程序路径
-                ' Builds the path <executable directory>\Data\矩阵运算\<comment>.sk. name_ can be
+                ' Builds the path <executable directory>\Calculator_Data\矩阵运算\<comment>.sk. name_ can be
                 ' reused as scratch because nothing after this passes it on.
-                name_ = My.Computer.FileSystem.GetFileInfo(name_).DirectoryName + "\" + "Data\矩阵运算\" + comment + ".sk"
+                name_ = My.Computer.FileSystem.GetFileInfo(name_).DirectoryName + "\" + "Calculator_Data\矩阵运算\" + comment + ".sk"
                 ' A matching .sk file means the command name exists in the help data but no branch
                 ' or fallback accepted these arguments. The message therefore points to help(...)
                 ' instead of reporting an unknown command.

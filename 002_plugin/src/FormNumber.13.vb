@@ -209,7 +209,7 @@ Partial Public Class FormNumber
         Dim loc1 As Integer
         Do While small > 0
             small -= 1
-            loc1 = InStrRev(temp(small), "\")
+            loc1 = InStrRev(temp(small), IO.Path.DirectorySeparatorChar)
             ' Keeps the file name without folder and the three-character ".sk" extension, e.g.
             ' "C:\a\inv.sk" has its last backslash at position 5, and Mid(..., 6, 3) gives "inv".
             Str1 &= Mid(temp(small), loc1 + 1, temp(small).Length - loc1 - 3) & "|"
@@ -381,7 +381,7 @@ Partial Public Class FormNumber
             End If
             result &= ")"
         Else
-            Do While a_ > 2
+            Do While a_ > 1
                 a_ -= 1
                 A(0, a_) = A(0, a_) / A(0, 0)
 
@@ -408,7 +408,7 @@ Partial Public Class FormNumber
                 a_ = P2.Length \ 3
                 Do While a_ > 0
                     a_ -= 1
-                    result = "(x^2+" & P2(0, a_).ToString & "*x+" & P2(2, a_).ToString & ")^" & P2(2, a_).ToString & "*" & result
+                    result = "(x^2+" & P2(0, a_).ToString & "*x+" & P2(1, a_).ToString & ")^" & P2(2, a_).ToString & "*" & result
 
                 Loop
 
@@ -564,7 +564,7 @@ Partial Public Class FormNumber
                     End If
                 Next
                 '从数组中剔除0,1 构建循环
-                n = a(0, 0) * a(loc, 0) + a(0, 1) * a(loc, 1)
+                n = a(0, 0) * a(loc, 0) - a(0, 1) * a(loc, 1)
 
                 temp = a(0, 0) + a(loc, 0)
                 result = "(x^2+" & temp.ToString & "*x+" & n.ToString & ")" & "*" & result

@@ -106,6 +106,34 @@ Partial Public Class FormNumber
         End If
     End Sub
 
+    ''' <summary>
+    ''' Rows split on ";" or line breaks, elements on spaces or commas; every row must have as
+    ''' many elements as the first. Stores the matrix under name and shows it.
+    ''' </summary>
+    Private Sub GetMatrix(value As String, name As String)
+        Dim rows() As String = value.Replace(vbCr, "").Replace(vbLf, ";").Split(New Char() {";"c}, StringSplitOptions.RemoveEmptyEntries)
+        Dim cells() As String
+        Dim i, j, n As Integer
+        Dim K(0, 0) As Double
+        Try
+            If rows.Length = 0 Then Throw New FormatException
+            For i = 0 To rows.Length - 1
+                cells = rows(i).Split(New Char() {" "c, ","c, vbTab}, StringSplitOptions.RemoveEmptyEntries)
+                If i = 0 Then n = cells.Length : ReDim K(rows.Length - 1, n - 1)
+                If cells.Length <> n Then Throw New FormatException
+                For j = 0 To n - 1
+                    K(i, j) = CDbl(cells(j))
+                Next
+            Next
+        Catch ex As Exception
+            RichTextBox_math1.Text &= vbCrLf & "输入数据有误"
+            RichTextBox_math1.SelectionStart = RichTextBox_math1.TextLength
+            Exit Sub
+        End Try
+        i = MathIndex(name)
+        显示矩阵(K, rows.Length, i)
+    End Sub
+
     Private Sub Eye2(A(,) As Double, ByRef Ret(,) As Double, m As Integer)
         Dim i, j As Integer
         Dim n As Integer = CInt(A.Length / m)
@@ -275,12 +303,12 @@ Partial Public Class FormNumber
         Data(0).Imag = 1
         DataName(0) = "i"
         RichTextBox_math1.Focus()
-        Diff("x", "x")
+        Module_Math_CopyCode.Diff("x", "x")
     End Sub
 
 
 #Region "数学"
-    Private Sub 求行列式ToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub 求行列式ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles 求行列式ToolStripMenuItem.Click
         RichTextBox_math1.Clear()
 
         Dim i As Integer
@@ -366,7 +394,7 @@ Partial Public Class FormNumber
 #End Region
 
 
-    Private Sub ToolStripMenuItem2_Click(sender As Object, e As EventArgs)
+    Private Sub ToolStripMenuItem2_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem2.Click
         Dim Dialog As New SaveFileDialog
         Dialog.Title = "选择保存的路径"
         Dialog.Filter = "*.txt|*.txt"
@@ -378,7 +406,7 @@ Partial Public Class FormNumber
     End Sub
 
 
-    Private Sub ToolStripMenuItem3_Click(sender As Object, e As EventArgs)
+    Private Sub ToolStripMenuItem3_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem3.Click
         Dim Dialog As New SaveFileDialog
         Dialog.Title = "选择保存的路径"
         Dialog.Filter = "*.txt|*.txt"
@@ -389,7 +417,7 @@ Partial Public Class FormNumber
     End Sub
 
 
-    Private Sub RichTextBox_express_KeyDown(sender As Object, e As KeyEventArgs)
+    Private Sub RichTextBox_express_KeyDown(sender As Object, e As KeyEventArgs) Handles RichTextBox_express.KeyDown
         If e.KeyValue <> Keys.Enter Then Exit Sub
 
         If RichTextBox_express.Lines.Count = 0 Then Exit Sub
@@ -560,34 +588,34 @@ Label_display:  RichTextBox_express.SelectionStart = RichTextBox_express.TextLen
     End Function
 
 
-    Private Sub 粘贴ToolStripMenuItem12_Click(sender As Object, e As EventArgs)
+    Private Sub 粘贴ToolStripMenuItem12_Click(sender As Object, e As EventArgs) Handles 粘贴ToolStripMenuItem12.Click
         RichTextBox_express.Paste()
     End Sub
 
 
-    Private Sub 复制ToolStripMenuItem12_Click(sender As Object, e As EventArgs)
+    Private Sub 复制ToolStripMenuItem12_Click(sender As Object, e As EventArgs) Handles 复制ToolStripMenuItem12.Click
         RichTextBox_express.Copy()
     End Sub
 
 
-    Private Sub 剪切ToolStripMenuItem12_Click(sender As Object, e As EventArgs)
+    Private Sub 剪切ToolStripMenuItem12_Click(sender As Object, e As EventArgs) Handles 剪切ToolStripMenuItem12.Click
         RichTextBox_express.Cut()
     End Sub
 
 
-    Private Sub 撤销ToolStripMenuItem11_Click(sender As Object, e As EventArgs)
+    Private Sub 撤销ToolStripMenuItem11_Click(sender As Object, e As EventArgs) Handles 撤销ToolStripMenuItem11.Click
         RichTextBox_express.Undo()
     End Sub
 
-    Private Sub 全选ToolStripMenuItem12_Click(sender As Object, e As EventArgs)
+    Private Sub 全选ToolStripMenuItem12_Click(sender As Object, e As EventArgs) Handles 全选ToolStripMenuItem12.Click
         RichTextBox_express.SelectAll()
     End Sub
 
-    Private Sub 清空ToolStripMenuItem12_Click(sender As Object, e As EventArgs)
+    Private Sub 清空ToolStripMenuItem12_Click(sender As Object, e As EventArgs) Handles 清空ToolStripMenuItem12.Click
         RichTextBox_express.Clear()
     End Sub
 
-    Private Sub ToolStripMenuItem4_Click(sender As Object, e As EventArgs)
+    Private Sub ToolStripMenuItem4_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem4.Click
         Dim Dialog As New OpenFileDialog
         Dialog.Filter() = "*.txt|*.txt|*.*|*.*"
         If Dialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
@@ -618,11 +646,11 @@ Label_display:  RichTextBox_express.SelectionStart = RichTextBox_express.TextLen
         RichTextBox1.Text = str
     End Sub
 
-    Private Sub RichTextBox_express_TextChanged(sender As Object, e As EventArgs)
+    Private Sub RichTextBox_express_TextChanged(sender As Object, e As EventArgs) Handles RichTextBox_express.TextChanged
         ShowLineNumber2()
     End Sub
 
-    Private Sub RichTextBox_express_VScroll(sender As Object, e As EventArgs)
+    Private Sub RichTextBox_express_VScroll(sender As Object, e As EventArgs) Handles RichTextBox_express.VScroll
         ShowLineNumber2()
     End Sub
 
@@ -645,22 +673,22 @@ Label_display:  RichTextBox_express.SelectionStart = RichTextBox_express.TextLen
         RichTextBox2.Text = str
     End Sub
 
-    Private Sub RichTextBox_math1_TextChanged(sender As Object, e As EventArgs)
+    Private Sub RichTextBox_math1_TextChanged(sender As Object, e As EventArgs) Handles RichTextBox_math1.TextChanged
         ShowLineNumber1()
     End Sub
 
-    Private Sub RichTextBox_math1_VScroll(sender As Object, e As EventArgs)
+    Private Sub RichTextBox_math1_VScroll(sender As Object, e As EventArgs) Handles RichTextBox_math1.VScroll
         ShowLineNumber1()
     End Sub
 
-    Private Sub ToolStripMenuItem9_Click(sender As Object, e As EventArgs)
+    Private Sub ToolStripMenuItem9_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem9.Click
         Dim Dialog As New FormFind
         Dialog.rich = RichTextBox_math1
         Dialog.findTxe = Dialog.rich.SelectedText
         Dialog.Show()
     End Sub
 
-    Private Sub ToolStripMenuItem10_Click(sender As Object, e As EventArgs)
+    Private Sub ToolStripMenuItem10_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem10.Click
         ' The help program is expected in a Calculator_Data folder beside the executable.
         Dim helpPath As String = My.Computer.FileSystem.GetFileInfo(Application.ExecutablePath).DirectoryName + "\Calculator_Data\"
         helpPath += "help.exe"
@@ -672,7 +700,7 @@ Label_display:  RichTextBox_express.SelectionStart = RichTextBox_express.TextLen
     End Sub
 
 #Region "函数定义"
-    Private Sub 清空全部变量ToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub 清空全部变量ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles 清空全部变量ToolStripMenuItem.Click
         ' This resets to the same one-column and single-"ans" state that the listing and save
         ' loops expect. Scalar variables in Data are kept.
         ReDim SymsMath(1, 0)
@@ -686,7 +714,7 @@ Label_display:  RichTextBox_express.SelectionStart = RichTextBox_express.TextLen
         RichTextBox_math1.SelectionStart = RichTextBox_math1.TextLength
     End Sub
 
-    Private Sub 保存全部变量ToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub 保存全部变量ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles 保存全部变量ToolStripMenuItem.Click
         Dim Dialog As New SaveFileDialog
         Dialog.Filter = "*.txt|*.txt"
         If Dialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
@@ -738,7 +766,7 @@ Label_display:  RichTextBox_express.SelectionStart = RichTextBox_express.TextLen
         End If
     End Sub
 
-    Private Sub 窗口置前ToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub 窗口置前ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles 窗口置前ToolStripMenuItem.Click
         ' The caption is the toggle state, so both menu captions must stay in step and match this
         ' literal.
         If 窗口置前ToolStripMenuItem.Text = "窗口置前" Then

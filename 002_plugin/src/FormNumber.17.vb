@@ -46,7 +46,7 @@ Partial Public Class FormNumber
             End If
             For i = 0 To k
                 For n = 0 To j
-                    m1(i, n) = Gamma(a, m1(i, n))
+                    m1(i, n) = Module_Math_CopyCode.Gamma(a, m1(i, n))
                 Next
             Next
         ElseIf Type_ = 2 Then
@@ -54,7 +54,7 @@ Partial Public Class FormNumber
                 For n = 0 To j
                     ' In VB, 1 / 2 is floating division and gives 0.5, not 0. Each element is
                     ' squared before the call.
-                    m1(i, n) = Gamma(1 / 2, m1(i, n) * m1(i, n))
+                    m1(i, n) = Module_Math_CopyCode.Gamma(1 / 2, m1(i, n) * m1(i, n))
                 Next
             Next
         ElseIf Type_ = 3 Then
@@ -82,7 +82,7 @@ Partial Public Class FormNumber
             End If
             For i = 0 To k
                 For n = 0 To j
-                    m1(i, n) = Gamma(a, m1(i, n) / 2)
+                    m1(i, n) = Module_Math_CopyCode.Gamma(a, m1(i, n) / 2)
                 Next
             Next
         End If
@@ -189,7 +189,7 @@ Partial Public Class FormNumber
         显示矩阵(m1, k, i)
     End Sub
 
-    Private Sub ToolStripMenuItem5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripMenuItem5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem5.Click
         窗口置前ToolStripMenuItem_Click(sender, e)
     End Sub
 
@@ -513,7 +513,7 @@ Partial Public Class FormNumber
 
     End Sub
 
-    Private Sub ToolStripMenuItem6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripMenuItem6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem6.Click
         MessageBox.Show(RichTextBox_math1.SelectionLength.ToString, "选区文本长度", MessageBoxButtons.OK, MessageBoxIcon.Information)
     End Sub
 

@@ -427,7 +427,7 @@ ErrorDo:
         fp.Show()
     End Sub
 
-    Private Sub 关于本程序ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub 关于本程序ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 关于本程序ToolStripMenuItem.Click, 关于本程序ToolStripMenuItem1.Click
         FormDescription.Show()
     End Sub
 

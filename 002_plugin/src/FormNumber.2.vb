@@ -28,6 +28,23 @@ Partial Public Class FormNumber
         Return -1
     End Function
     ''' <summary>
+    ''' Column of SymsMath holding the scalar or symbol name_, or -1. Column 0 is never used.
+    ''' </summary>
+    Private Function GetSymIndex(ByVal name_ As String) As Integer
+        Dim i As Integer = SymsMath.Length \ 2
+        Do While i > 1
+            i -= 1
+            If SymsMath(0, i) = name_ Then Return i
+        Loop
+        Return -1
+    End Function
+    ''' <summary>
+    ''' Unlike Trim, which removes only spaces, this removes line breaks and tabs at both ends too.
+    ''' </summary>
+    Private Function Trim_(ByVal str As String) As String
+        Return str.Trim
+    End Function
+    ''' <summary>
     ''' Returns the scalar slot for Name_, creating it at the end if needed. If the name was a
     ''' matrix, that matrix is removed first. "ans" skips the matrix check, so slot 0 of Math1 is
     ''' never removed here.
@@ -314,7 +331,7 @@ Partial Public Class FormNumber
     Private Sub GetPiOrE(ByVal n As String, ByVal Filename As String, ByVal name_ As String)
         Dim i As Integer
         Dim ret As String = Application.ExecutablePath
-        i = InStrRev(ret, "\")
+        i = InStrRev(ret, IO.Path.DirectorySeparatorChar)
         ret = Mid(ret, 1, i) & "Calculator_Data\矩阵运算\" & Filename & ".s"
         If My.Computer.FileSystem.FileExists(ret) = False Then
             RichTextBox_math1.Text &= vbCrLf & Filename & "文件数据丢失"

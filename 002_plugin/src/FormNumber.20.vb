@@ -686,7 +686,7 @@ x3:
         End If
     End Sub
 
-    Private Sub ToolStripMenuItem8_Click(sender As Object, e As EventArgs)
+    Private Sub ToolStripMenuItem8_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem8.Click
         ' The menu text is the state. While it reads "自动换行", a click turns wrapping off and
         ' relabels the item, so changing either label string breaks the toggle.
         If ToolStripMenuItem8.Text = "自动换行" Then

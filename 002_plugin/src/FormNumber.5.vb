@@ -53,7 +53,7 @@ Partial Public Class FormNumber
                 temp(index, j1) = temp(index, j1) - u
                 ' 1.4142135623731 is √2. With u = 1, o = 2 and x = 3, z = 2 / 2.828 ≈ 0.707.
                 temp(index, j1) /= 1.4142135623731 * o
-                temp(index, j1) = Gamma(1 / 2, temp(index, j1) * temp(index, j1)) + 1
+                temp(index, j1) = Module_Math_CopyCode.Gamma(1 / 2, temp(index, j1) * temp(index, j1)) + 1
                 temp(index, j1) /= 2
             Next
         Next

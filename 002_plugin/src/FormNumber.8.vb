@@ -211,13 +211,13 @@ Partial Public Class FormNumber
     Private Sub 清空ToolStripMenuItem10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 清空ToolStripMenuItem10.Click
         RichTextBox_math1.Clear()
     End Sub
-    Private Sub ToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem1.Click
         RichTextBox_math1.Undo()
     End Sub
     Private Sub 全选ToolStripMenuItem10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 全选ToolStripMenuItem10.Click
         RichTextBox_math1.SelectAll()
     End Sub
-    Private Sub RichTextBox_math1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub RichTextBox_math1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles RichTextBox_math1.KeyDown
         If e.KeyCode = Keys.Enter Then
             If RichTextBox_math1.Lines.Length = 0 Then Exit Sub
             Dim cmd__, ctmep As String

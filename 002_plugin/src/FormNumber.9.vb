@@ -401,8 +401,8 @@ Partial Public Class FormNumber
                     End If
                 ElseIf ansname = "polyfactors" Then
                     '多项式因式展开
-                    Math_Matrix_PolyFactor2(M1, M1.Length, T1)
-                    Exit Sub
+                    H1index = Math_Matrix_PolyFactor2(M1, M1.Length, T1)
+                    If H1index = 0 Then Exit Sub
                 ElseIf ansname = "vander" Then
                     '范德蒙矩阵
                     If M1.Length < 2 Then
@@ -1369,6 +1369,7 @@ Partial Public Class FormNumber
                                 Exit Sub
                             End If
                         ElseIf ansname = "eig" Then
+                            H1index = Math1(ABCindex(0)).m
                             If Math_Matrix_EigenValue(M1, Math1(ABCindex(0)).m, CShort(B(1)), CShort(B(2)), T1, False) = False Then
                                 RichTextBox_math1.Text &= vbNewLine & "计算失败"
                                 RichTextBox_math1.SelectionStart = RichTextBox_math1.TextLength

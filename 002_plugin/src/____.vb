@@ -9,7 +9,7 @@ Partial Public Class FormNumber
 #Region "轻代码"
 
     '显示变量按钮
-    Private Sub 查看变量ToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub 查看变量ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles 查看变量ToolStripMenuItem.Click
         ' Prints from the last entry to the first. This assumes at least one entry, and the name
         ' for each next entry is appended after L is decremented.
         Dim L As Integer = Data.Length - 1
@@ -39,7 +39,7 @@ Partial Public Class FormNumber
         RichTextBox_express.SelectionStart = RichTextBox_express.TextLength
     End Sub
     '设置是否自动换行
-    Private Sub 自动换行ToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub 自动换行ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles 自动换行ToolStripMenuItem.Click
         ' The caption is the only record of the wrap state, so these literals must match the
         ' captions set below.
         If 自动换行ToolStripMenuItem.Text = "自动换行" Then
@@ -63,7 +63,7 @@ Partial Public Class FormNumber
         If L > -1 Then f = SymsMath(1, L)
         If NameIsApply(x) = False Then Exit Sub
         Dim x1 As String = x
-        x = Diff(f, x)
+        x = Module_Math_CopyCode.Diff(f, x)
         If x = "" Then
             RichTextBox_math1.Text &= vbNewLine & "请仔细检查你的表达式是否有误:" & f
             Exit Sub
@@ -127,7 +127,7 @@ Top:        L = SymIndex(name_)
             While N1 < N
                 N1 += 1
                 factorial *= N1
-                str2 = Diff(str2, x)
+                str2 = Module_Math_CopyCode.Diff(str2, x)
 
                 f = RegReplace(str2, "\b" & x & "\b", x0)
                 PluralRunMain(f, a, 0)
@@ -193,7 +193,7 @@ Top:        L = SymIndex(name_)
             Exit Sub
         End Try
         ' The first derivative is taken here, so the loop below runs only N-1 more times.
-        Dim str As String = Diff(f, x)
+        Dim str As String = Module_Math_CopyCode.Diff(f, x)
         If str = "" Then
             RichTextBox_math1.Text &= vbNewLine & "错误的函数表达式:" & f
             Exit Sub
@@ -201,7 +201,7 @@ Top:        L = SymIndex(name_)
         For y = 1 To N - 1
             ' Once the result is "0", every further derivative is also zero.
             If str = "0" Then Exit For
-            f = Diff(str, x)
+            f = Module_Math_CopyCode.Diff(str, x)
             If f = "" Then
                 MessageBox.Show("很抱歉,当你看到这个对话框时表示程序执行出错,请右键粘贴把数据发给我,让我对函数进行修正.", "出错了")
                 f = "f=""" & str & """" & vbNewLine & "执行命令diffs(f)时运行出错"
@@ -277,7 +277,7 @@ Top:        L = SymIndex(name_)
         RichTextBox_math1.Text &= vbNewLine & name_ & " =" & vbNewLine & """" & n_ & """"
     End Sub
     '清除所有变量
-    Private Sub ToolStripMenuItem11_Click(sender As Object, e As EventArgs)
+    Private Sub ToolStripMenuItem11_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem11.Click
         ' Keeps only index 0, the default variable.
         If DataName.Length <> 1 Then
             ReDim Preserve DataName(0)
