@@ -16,17 +16,17 @@ Public Class SolveTests
             Assert.Contains("1.40000000000000", out)
         Next
         ' Singular but consistent: solve sets the free unknown to 0, solve2 to 1; null solves a*x=0.
-        Run(f, "s=[1 2;2 4]") : Run(f, "t=[3;6]")
-        Assert.Matches("3\.0+\s+0\.0+ \]", Run(f, "x=solve(s,t)"))
-        Assert.Matches("1\.0+\s+1\.0+ \]", Run(f, "x=solve2(s,t)"))
+        Run(f, "s=[1 2;2 4]") : Run(f, "c=[3;6]")
+        Assert.Matches("3\.0+\s+0\.0+ \]", Run(f, "x=solve(s,c)"))
+        Assert.Matches("1\.0+\s+1\.0+ \]", Run(f, "x=solve2(s,c)"))
         Assert.Contains("-0.5000000000000", Run(f, "x=null(s)"))
     End Sub
 
     <Fact>
     Public Sub SparseSolvers()
         ' Tridiagonal rows [sub diag super]: 2x0+x1=1, x0+2x1+x2=2, x1+2x2+x3=3, x2+2x3=4.
-        Dim f = Setup("t=[0 2 1;1 2 1;1 2 1;1 2 0]", "r=[1;2;3;4]")
-        Assert.Matches("0\.0+\s+1\.0+\s+0\.0+\s+2\.0+ \]", Run(f, "x=sptri3(t,r)"))
+        Dim f = Setup("w=[0 2 1;1 2 1;1 2 1;1 2 0]", "r=[1;2;3;4]")
+        Assert.Matches("0\.0+\s+1\.0+\s+0\.0+\s+2\.0+ \]", Run(f, "x=sptri3(w,r)"))
         ' Skyline storage of [4 1 0;1 4 1;0 1 4]: rows [4], [1 4], [1 4].
         Run(f, "v=[4;1;4;1;4]") : Run(f, "i=[0;1;3;5]") : Run(f, "b=[1;2;3]")
         Dim out = Run(f, "x=spvarbandw(v,i,b)")
@@ -37,8 +37,8 @@ Public Class SolveTests
     <Fact>
     Public Sub LinearProgramming()
         ' max 3x1+5x2, x1<=4, 2x2<=12, 3x1+2x2<=18.
-        Dim f = Setup("a=[1 0;0 2;3 2]", "b=[4;12;18]", "z=[3 5]", "t=[-1;-1;-1]")
-        Dim out = Run(f, "r=linprog(a,b,z,t)")
+        Dim f = Setup("a=[1 0;0 2;3 2]", "b=[4;12;18]", "z=[3 5]", "c=[-1;-1;-1]")
+        Dim out = Run(f, "r=linprog(a,b,z,c)")
         Assert.Contains("x1=2" & vbLf & "x2=6" & vbLf & "max=36", out.Replace(vbCr, ""))
     End Sub
 
@@ -73,7 +73,7 @@ Public Class SolveTests
 
     <Fact>
     Public Sub FittingAndInterpolation()
-        Dim f = Setup("x=[1;2;3;4]", "y=[2;4;6;8.5]", "xi=[1;2;3]", "yi=[1;4;9]", "sx=[0;1;2;3;4]", "sy=[0;1;8;27;64]")
+        Dim f = Setup("x=[1;2;3;4]", "y=[2;4;6;8.5]", "xi=[1 2 3]", "yi=[1 4 9]", "sx=[0;1;2;3;4]", "sy=[0;1;8;27;64]")
         Assert.Matches("""2\.15\*x-0\.250*\d?""", Run(f, "f=polyfit(x,y,1)"))
         Assert.Contains("+2.15*x""", Run(f, "l=linefit(x,y)"))
         Assert.Contains("6.25000000000000", Run(f, "z=interpl(xi,yi,2.5)"))
@@ -96,17 +96,17 @@ Public Class SolveTests
 
     <Fact>
     Public Sub RejectedInputs()
-        Dim f = Setup("s=[1 2;2 4]", "t=[3;7]", "k=[1 2 3;4 5 6]", "b=[1;2]", "w=[1 2 1;1 2 1;1 2 0]", "r=[1;2;3]",
+        Dim f = Setup("s=[1 2;2 4]", "c=[3;7]", "k=[1 2 3;4 5 6]", "b=[1;2]", "w=[1 2 1;1 2 1;1 2 0]", "r=[1;2;3]",
                       "v=[4;1;-4;1;4]", "i=[0;1;3;5]", "x=[1;2]", "y=[1;4;9]", "sig=[1;2;3;4]")
-        Assert.StartsWith("求解失败.请检查矩阵维数是否对应，或者矩阵是否非奇异", Run(f, "z=gauss(s,t)"))
-        Assert.StartsWith("计算出错。请仔细检查矩阵。是否是行列式非0的方阵", Run(f, "z=cra(s,t)"))
+        Assert.StartsWith("求解失败.请检查矩阵维数是否对应，或者矩阵是否非奇异", Run(f, "z=gauss(s,c)"))
+        Assert.StartsWith("计算出错。请仔细检查矩阵。是否是行列式非0的方阵", Run(f, "z=cra(s,c)"))
         Assert.StartsWith("计算出错。请仔细检查矩阵。是否是行列式非0的方阵", Run(f, "z=cra2(k,b)"))
-        Assert.Equal("求解失败，请仔细检查矩阵是否有误", Run(f, "z=solve(s,t)"))
-        Assert.Equal("求解失败.请检查矩阵维数是否对应.", Run(f, "z=solve2(s,t)"))
-        Assert.StartsWith("计算出错。请仔细检查矩阵。是否维数一致", Run(f, "z=bandwidth(s,t)"))
+        Assert.Equal("求解失败，请仔细检查矩阵是否有误", Run(f, "z=solve(s,c)"))
+        Assert.Equal("求解失败.请检查矩阵维数是否对应.", Run(f, "z=solve2(s,c)"))
+        Assert.StartsWith("计算出错。请仔细检查矩阵。是否维数一致", Run(f, "z=bandwidth(s,c)"))
         Assert.StartsWith("求解失败.请仔细检查第一个参数矩阵是否是m*3", Run(f, "z=sptri3(w,r)"))
         Assert.StartsWith("程序执行失败", Run(f, "z=spvarbandw(v,i,r)"))
-        Assert.StartsWith("插值失败", Run(f, "z=interpl(x,y,2)"))
+        Assert.StartsWith("插值失败", Run(f, "z=interpl(r,y,2)"))
         Assert.StartsWith("函数执行有误", Run(f, "z=spline(r,y,0,0,2)"))
         Assert.Equal("运算出错", Run(f, "z=polyfit(x,b,3)"))
         Assert.Equal("请检查输入的格式是否符合本程序标准.", Run(f, "z=fft(sig,3)"))

@@ -690,7 +690,7 @@ Label_display:  RichTextBox_express.SelectionStart = RichTextBox_express.TextLen
 
     Private Sub ToolStripMenuItem10_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem10.Click
         ' The help program is expected in a Calculator_Data folder beside the executable.
-        Dim helpPath As String = My.Computer.FileSystem.GetFileInfo(Application.ExecutablePath).DirectoryName + "\Calculator_Data\"
+        Dim helpPath As String = My.Computer.FileSystem.GetFileInfo(Application.ExecutablePath).DirectoryName & IO.Path.DirectorySeparatorChar & "Calculator_Data" & IO.Path.DirectorySeparatorChar
         helpPath += "help.exe"
         If My.Computer.FileSystem.FileExists(helpPath) Then
             System.Diagnostics.Process.Start(helpPath)

@@ -211,7 +211,7 @@ Partial Public Class FormNumber
     Private Sub Helpommant(ByVal name_ As String)
         Dim path, path2 As String
         path = Application.ExecutablePath
-        path2 = My.Computer.FileSystem.GetFileInfo(path).DirectoryName & "\Calculator_Data\"
+        path2 = My.Computer.FileSystem.GetFileInfo(path).DirectoryName & IO.Path.DirectorySeparatorChar & "Calculator_Data" & IO.Path.DirectorySeparatorChar
         path = path2 & "help.exe"
         ' Both help.exe and Calculator_Data\矩阵运算\<name>.sk must exist before the help process
         ' starts.

@@ -499,17 +499,17 @@ Module Module_Math_Solve
         a = r(0, 0) : b = r(1, 0)
         Return True
     End Function
-    '拉格朗日插值:x、y同维(x_m行,每列一组数据),z的列数与y相同,第j列在第j组数据上插值;返回结果行数,0表示失败
+    '拉格朗日插值:x、y同维(x_m行,每行一组数据),z的列数与x的行数相同,第c列在第c组数据上插值;返回结果行数,0表示失败
     Function Math_Matrix_LagrangeInterplation(ByVal x(,) As Double, ByVal y(,) As Double, ByVal x_m As Integer, ByVal y_m As Integer, ByVal z(,) As Double, ByVal z_m As Integer, ByRef Ret(,) As Double) As Integer
         Dim n As Integer = y.Length \ y_m, i, j, k, c As Integer, l As Double
-        If x_m <> y_m OrElse x.Length <> y.Length OrElse z.Length <> z_m * n OrElse y_m < 2 Then Return 0
-        ReDim Ret(z_m - 1, n - 1)
-        For c = 0 To n - 1
+        If x_m <> y_m OrElse x.Length <> y.Length OrElse z.Length <> z_m * y_m OrElse n < 2 Then Return 0
+        ReDim Ret(z_m - 1, y_m - 1)
+        For c = 0 To y_m - 1
             For k = 0 To z_m - 1
-                For i = 0 To y_m - 1
-                    l = y(i, c)
-                    For j = 0 To y_m - 1
-                        If j <> i Then l *= (z(k, c) - x(j, c)) / (x(i, c) - x(j, c))
+                For i = 0 To n - 1
+                    l = y(c, i)
+                    For j = 0 To n - 1
+                        If j <> i Then l *= (z(k, c) - x(c, j)) / (x(c, i) - x(c, j))
                     Next
                     Ret(k, c) += l
                 Next
