@@ -406,7 +406,7 @@ Partial Public Class FormNumber
             j = ret_.Length - 1
             Dim F_(j, 0) As Double
             Do While j >= 0
-                F_(j, 0) = CDbl(Vals(j))
+                F_(j, 0) = CDbl(Vals(j)) * (CDbl(b) - CDbl(a)) / 2
                 j -= 1
             Loop
             '
