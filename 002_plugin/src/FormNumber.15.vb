@@ -530,11 +530,11 @@ Partial Public Class FormNumber
             ToolStripMenuItem12.DropDownItems.Add(item)
             AddHandler item.Click, AddressOf ToolStripMenuItemClick    '创建变量菜单;
         Else
-            i = ToolStripMenuItem12.DropDownItems.Count
-            While (i > 0)
-                i -= 1
-                If name = ToolStripMenuItem12.DropDownItems(i).Text Then
-                    item = ToolStripMenuItem12.DropDownItems(i)
+            Dim j As Integer = ToolStripMenuItem12.DropDownItems.Count
+            While (j > 0)
+                j -= 1
+                If name = ToolStripMenuItem12.DropDownItems(j).Text Then
+                    item = ToolStripMenuItem12.DropDownItems(j)
                     Exit While
                 End If
             End While

@@ -14,7 +14,7 @@ Partial Public Class FormNumber
         '当isType为1是求交点,为2是求夹角,为3是求2直线的距离.par3和par4可以为空.
         '如果在合成中,此函数只能用于unit.
         Dim Unit(,), Unit1(,), Unit2(,), Unit3(,), F(,) As Double
-        Dim Coef() As Double, Temp As Double
+        Dim Coef() As Double
         Dim i As Integer
 
         ReDim Unit(0, 0)
@@ -145,11 +145,11 @@ Partial Public Class FormNumber
                         Unit2(0, i) -= Unit3(0, i)
                         Unit(0, i) -= Unit1(0, i)
                     Next i
-                    If Unit2(0, 0) = 0 And Unit2(0, 1) = 0 And Unit2(0, 1) = 0 Then
+                    If Unit2(0, 0) = 0 And Unit2(0, 1) = 0 And Unit2(0, 2) = 0 Then
                         par1 = "提供的直线坐标数据有误."
                         GoTo 10000
                     End If
-                    If Unit(0, 0) = 0 And Unit(0, 1) = 0 And Unit(0, 1) = 0 Then
+                    If Unit(0, 0) = 0 And Unit(0, 1) = 0 And Unit(0, 2) = 0 Then
                         par1 = "提供的直线坐标数据有误."
                         GoTo 10000
                     End If
@@ -157,22 +157,14 @@ Partial Public Class FormNumber
                     For i = 0 To 2
                         F(0, 0) -= Unit(0, i) * Unit(0, i)
                         F(0, 1) += Unit(0, i) * Unit2(0, i)
-                        F(0, 2) = Unit(0, i) * (Unit3(0, i) - Unit1(0, i))
+                        F(0, 2) += Unit(0, i) * (Unit3(0, i) - Unit1(0, i))
                         F(1, 0) -= Unit2(0, i) * Unit(0, i)
                         F(1, 1) += Unit2(0, i) * Unit2(0, i)
-                        F(1, 2) = Unit2(0, i) * (Unit3(0, i) - Unit1(0, i))
+                        F(1, 2) += Unit2(0, i) * (Unit3(0, i) - Unit1(0, i))
                     Next i
-                    Temp = F(0, 0)
-                    F(0, 0) *= F(1, 0)
-                    F(0, 1) *= F(1, 0)
-                    F(0, 2) *= F(1, 0)
-                    F(0, 0) *= Temp
-                    F(0, 1) *= Temp
-                    F(0, 2) *= Temp
-
                     ReDim Coef(1)
-                    Coef(0) = F(0, 1) - F(1, 1)
-                    Coef(1) = F(1, 2) - F(0, 2)
+                    Coef(0) = F(0, 1) * F(1, 0) - F(1, 1) * F(0, 0)
+                    Coef(1) = F(1, 2) * F(0, 0) - F(0, 2) * F(1, 0)
                     If Coef(0) = 0 And Coef(1) = 0 Then
                         ' This branch measures from P2 to its projection on line two, Q2 -
                         ' d2*((Q2-P2)·d2/|d2|^2), and leaves the squared distance in F(0,0).
@@ -264,7 +256,7 @@ Partial Public Class FormNumber
 
             If IsTyep = 3 Then
                 ' If f names a stored symbol, its expression text is used instead.
-                i = SymIndex(f)
+                i = GetSymIndex(f)
                 If i > -1 Then
                     f = SymsMath(1, i)
                 End If

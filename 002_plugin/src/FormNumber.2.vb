@@ -174,30 +174,16 @@ Partial Public Class FormNumber
 
         Dim r As String = "Public Function Main()As String" & vbCrLf
         Dim ret As String = code
-        ret = ret.Replace("sin(", "")
-        ret = ret.Replace("cos(", "")
-        ret = ret.Replace("tan(", "")
-        ret = ret.Replace("asin(", "")
-        ret = ret.Replace("acos(", "")
-        ret = ret.Replace("atan(", "")
-        ret = ret.Replace("atan2(", "")
-        ret = ret.Replace("sinh(", "")
-        ret = ret.Replace("cosh(", "")
-        ret = ret.Replace("tanh(", "")
-        ret = ret.Replace("log10(", "")
-        ret = ret.Replace("log(", "")
-        ret = ret.Replace("exp(", "")
-        ret = ret.Replace("abs(", "")
         ret = ret.Replace(")", "")
-        ret = ret.Replace("(", "")
+        ret = ret.Replace("(", "|")
         ret = ret.Replace("+", "|")
         ret = ret.Replace("-", "|")
         ret = ret.Replace("*", "|")
         ret = ret.Replace("/", "|")
         ret = ret.Replace("\", "|")
         ret = ret.Replace("^", "|")
-        ' Function names, parentheses and operators are stripped so that only operand names
-        ' remain. Tokens that match no matrix (numbers, scalars) are ignored.
+        ' Parentheses and operators split the text so that function names and operand names become
+        ' separate tokens. Tokens that match no matrix (function names, numbers, scalars) are ignored.
         k = ret.Split("|"c) '把数学符号代入到A=B*C中B,C中，求出式中所的矩阵
         For i = 0 To k.Length - 1
             For ii = Math1.Length - 1 To 0 Step -1

@@ -322,14 +322,14 @@ Partial Public Class FormNumber
         End If
     End Sub
     ''' <summary>
-    ''' Returns the smallest prime factor of a, or 0 when a is 1 or an odd prime. Every even a
+    ''' Returns the smallest prime factor of a, or 0 when a is 1 or a prime. Every other even a
     ''' returns 2. For example, 15 gives 3, 49 gives 7 and 13 gives 0.
     ''' </summary>
     Private Function IsPrimeNumber(ByVal a As Long) As Integer
         If a = 1 Then
             Return 0
         End If
-        If a Mod 2 = 0 Then
+        If a Mod 2 = 0 And a <> 2 Then
             Return 2
         End If
         Dim top As Integer

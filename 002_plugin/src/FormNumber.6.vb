@@ -231,6 +231,7 @@ Partial Public Class FormNumber
         sc1 += vbCrLf & "ret2_=" & f
         sc1 += vbCrLf & "ret2_*=0.295524224714753"
         sc1 += vbCrLf & "ret_+=ret2_"
+        sc1 += vbCrLf & "ret_*=(" & b & "-" & a & ")/2"
         sc1 += vbCrLf & "Return ret_.ToString" & vbCrLf & "End Function"
         sc1 = RunCode(sc1)
         If sc1 = "" Then

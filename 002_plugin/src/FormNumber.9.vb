@@ -662,7 +662,7 @@ Partial Public Class FormNumber
                         H1index = RandMatrix(maosp, 4, 4, T1)
                     ElseIf ansname = "hilbert" Then
                         '希尔伯特
-                        If m < 0 Then
+                        If m < 1 Then
                             RichTextBox_math1.Text &= vbNewLine & "n次Hilbert方阵的n不能小于1"
                             RichTextBox_math1.SelectionStart = RichTextBox_math1.TextLength
                             Exit Sub
@@ -671,7 +671,7 @@ Partial Public Class FormNumber
                         H1index = m
                     ElseIf ansname = "pascal" Then
                         '帕斯卡方阵
-                        If m < 0 Then
+                        If m < 1 Then
                             RichTextBox_math1.Text &= vbNewLine & "n阶Pascal方阵的n不能小于1"
                             RichTextBox_math1.SelectionStart = RichTextBox_math1.TextLength
                             Exit Sub

@@ -1240,33 +1240,10 @@ Module Module_Math_CopyCode
         d = px1 - px2
         e = py1 - py2
         c = (bb * d + cc * e) / Math.Sqrt(c)
-        bb /= Math.Sqrt(bb * bb + cc * cc)
-        d /= Math.Sqrt(d * d + e * e)
         b = c * c
         Dim f As Double = Math.Sqrt(1 - b)
-        If bb < 0 Then
-            If cc > 0 Then
-                If e > 0 Then
-                    If d > bb Then f = -f
-                ElseIf bb < 0 And d > Math.Abs(bb) Then
-                    f = -f
-                End If
-            ElseIf d < 0 Then
-                If e > cc Then f = -f
-            ElseIf bb < 0 And Math.Abs(bb) > d Then
-                f = -f
-            End If
-        ElseIf cc > 0 Then
-            If d > 0 Then
-                If e < cc Then f = -f
-            ElseIf d < 0 And Math.Abs(d) < bb Then
-                f = -f
-            End If
-        ElseIf e < 0 Then
-            If d < bb Then f = -f
-        ElseIf d < 0 And Math.Abs(d) > bb Then
-            f = -f
-        End If
+        ' f is the sine of the axis angle, measured from the first leg away from the apex (x3, y3).
+        If d * (x3 - x2) + e * (y3 - y2) > 0 Then f = -f
         d2 = 2 * d3 * c * f
         e3 = e1 * (1 - b) + d1 * b - d2
         d2 += e1 * b + d1 * (1 - b)

@@ -282,6 +282,7 @@ Top:        L = SymIndex(name_)
         If DataName.Length <> 1 Then
             ReDim Preserve DataName(0)
             ReDim Preserve Data(0)
+            ToolStripMenuItem12.DropDownItems.Clear()
         End If
         RichTextBox_express.Text &= vbNewLine & "变量清空完毕(程序默认的变量不能清除)" & vbNewLine
         RichTextBox_express.SelectionStart = RichTextBox_express.TextLength
