@@ -323,7 +323,7 @@ Partial Public Class FormNumber
         x = Application.ExecutablePath
         ' x ends in "plot3.", so the extensions x, y, z, info and exe are appended to it. Each
         ' file is overwritten, not appended to.
-        x = My.Computer.FileSystem.GetFileInfo(x).DirectoryName & "\Calculator_Data\Plot3\plot3."
+        x = IO.Path.Combine(My.Computer.FileSystem.GetFileInfo(x).DirectoryName, "Calculator_Data", "Plot3", "plot3.")
         y = x & "y"
         z = x & "z"
 

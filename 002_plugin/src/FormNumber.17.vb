@@ -53,8 +53,8 @@ Partial Public Class FormNumber
             For i = 0 To k
                 For n = 0 To j
                     ' In VB, 1 / 2 is floating division and gives 0.5, not 0. Each element is
-                    ' squared before the call.
-                    m1(i, n) = Module_Math_CopyCode.Gamma(1 / 2, m1(i, n) * m1(i, n))
+                    ' multiplied by its absolute value, so Gamma's odd extension keeps erf odd.
+                    m1(i, n) = Module_Math_CopyCode.Gamma(1 / 2, m1(i, n) * Math.Abs(m1(i, n)))
                 Next
             Next
         ElseIf Type_ = 3 Then

@@ -675,7 +675,7 @@ x3:
             b(i) = arry(i)
             i -= 1
         Loop
-        init = NonLinerSolve(b, c, d, "0.00001", "0.01", 100)
+        init = NonLinerSolve(b, c, d, e.ToString, f.ToString, m)
         If init Is Nothing Then
             RichTextBox_math1.Text = RichTextBox_math1.Text + vbCrLf + "计算出错,请仔细检查表达式是否有误!"
         Else

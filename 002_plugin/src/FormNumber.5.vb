@@ -2,7 +2,7 @@ Partial Public Class FormNumber
     Inherits Form
 
     ''' <summary>
-    ''' Evaluates (Gamma(1/2, z²) + 1) / 2 with z = (x - u1) / (√2·o1), for a number or for every
+    ''' Evaluates (Gamma(1/2, z·|z|) + 1) / 2 with z = (x - u1) / (√2·o1), for a number or for every
     ''' element of a stored matrix, and stores the result under name_.
     ''' </summary>
     Private Sub NormalDistribution(ByVal x As String, ByVal u1 As String, ByVal o1 As String, ByVal name_ As String)
@@ -53,7 +53,7 @@ Partial Public Class FormNumber
                 temp(index, j1) = temp(index, j1) - u
                 ' 1.4142135623731 is √2. With u = 1, o = 2 and x = 3, z = 2 / 2.828 ≈ 0.707.
                 temp(index, j1) /= 1.4142135623731 * o
-                temp(index, j1) = Module_Math_CopyCode.Gamma(1 / 2, temp(index, j1) * temp(index, j1)) + 1
+                temp(index, j1) = Module_Math_CopyCode.Gamma(1 / 2, temp(index, j1) * Math.Abs(temp(index, j1))) + 1
                 temp(index, j1) /= 2
             Next
         Next

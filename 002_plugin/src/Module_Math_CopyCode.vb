@@ -202,10 +202,11 @@ Module Module_Math_CopyCode
         Dim f, g As Double
         If a < 0 Then f = -a Else f = a
         If b < 0 Then g = -b Else g = b
-        f = CosInt_Call(g)
+        If a = 0 Then f = 0 Else f = CosInt_Call(f)
+        g = CosInt_Call(g)
         If a < 0 Then f = -f
         If b < 0 Then g = -g
-        Return f - g
+        Return g - f
     End Function
 
     Function ExpInt(ByVal a As Double, ByVal b As Double) As Double
@@ -702,8 +703,8 @@ Module Module_Math_CopyCode
         ret3 = 1
         ret4 = 1
         For e = 1 To 100
-            dd = (a + e) * (a + e + b) * x
-            dd /= -((a + e + e) * (a + e + e + 1))
+            dd = (a + e - 1) * (a + e + b - 1) * x
+            dd /= -((a + e + e - 2) * (a + e + e - 1))
             ret1 = ret2 + dd * ret1
             ret3 = ret4 + dd * ret3
             ret5 = ret1 / ret3
@@ -782,10 +783,10 @@ Module Module_Math_CopyCode
         Next
         m2(n, 0) = hh
         m2(n, 1) = CDbl(strs(n)) + hh2
-        hh2 = 2 / h
+        hh2 = 1 / (2 * h)
         strs = str.Split(" ")
-        f1(0, 0) += CDbl(strs(0)) * hh2
-        f1(n, 0) -= CDbl(strs(n)) * hh2
+        f1(0, 0) += CDbl(strs(0)) * hh2 * ua : m2(0, 2) += CDbl(strs(0)) * hh2
+        f1(n, 0) -= CDbl(strs(n)) * hh2 * ub : m2(n, 0) -= CDbl(strs(n)) * hh2
         For i As Integer = 1 To n - 1
             hh = CDbl(strs(i)) * hh2
             m2(i, 0) -= hh
@@ -811,11 +812,11 @@ Module Module_Math_CopyCode
                     If x0(i, j) <= f1(idx, 0) Then Exit For
                 Next
                 If idx = 0 Then
-                    x0(i, j) = ua * (x0(i, j) - a) + ex(0, 0) * (f1(0, 0) - x0(i, j))
+                    x0(i, j) = ua * (f1(0, 0) - x0(i, j)) + ex(0, 0) * (x0(i, j) - a)
                 ElseIf idx = n + 1 Then
-                    x0(i, j) = ex(n, 0) * (x0(i, j) - f1(n, 0)) + ub * (b - x0(i, j))
+                    x0(i, j) = ex(n, 0) * (b - x0(i, j)) + ub * (x0(i, j) - f1(n, 0))
                 Else
-                    x0(i, j) = ex(idx - 1, 0) * (x0(i, j) - f1(idx - 1, 0)) + ex(idx, 0) * (f1(idx, 0) - x0(i, j))
+                    x0(i, j) = ex(idx - 1, 0) * (f1(idx, 0) - x0(i, j)) + ex(idx, 0) * (x0(i, j) - f1(idx - 1, 0))
                 End If
                 x0(i, j) /= h
             Next
