@@ -41,4 +41,78 @@ Public Class PlotTests
         Assert.Equal("无法识别的矩阵变量:q", Run(f, "plot3(x,y,q)"))
         Assert.Equal("plot3函数只接收3-4个参数", Run(f, "plot3(x,y)"))
     End Sub
+
+    Private Shared Function Opened(Of T As Form)() As T
+        Return Application.OpenForms.OfType(Of T)().Last()
+    End Function
+
+    ' The chart, late bound: its members are the same in the library and in its stand-in.
+    Private Shared Function Chart(w As Form) As Object
+        Return w.Controls.Find("Chart1", True)(0)
+    End Function
+
+    <Fact>
+    Public Sub PlotHandsVectorsAndFunctionsToDrawShowAndRejectsUnequalSizes()
+        Dim f = NewCalculator()
+        Run(f, "x=[1 2 3]") : Run(f, "y=[4 5 6]") : Run(f, "w=[1 2]")
+        Run(f, "plot(x,y)")
+        Dim d = Opened(Of plugin.DrawShow)()
+        Assert.Equal({"x", "y"}, {d.x(0).Name, d.y(0).Name})
+        Assert.NotNull(d.PictureBox1.Image)
+        d.Close()
+        Run(f, "g=""x^2""") : Run(f, "plot(g,x)")
+        Assert.Equal({{1.0, 4, 9}}, Grid(Opened(Of plugin.DrawShow)().y(0)))
+        Assert.Equal("本函数使用出错.请使用help(plot)命令进行详细查询其用法", Run(f, "plot(x,w)"))
+    End Sub
+
+    <Fact>
+    Public Sub FplotSubplotAndSymbolicFplotOpenTheChart()
+        Dim f = NewCalculator()
+        Run(f, "x=[1 2 3]") : Run(f, "y=[4 5 6]") : Run(f, "z=[7 8 9]") : Run(f, "g=""x^2""")
+        Run(f, "fplot(x,y)")
+        Dim w = Opened(Of plugin.FormFPlot)()
+        Assert.True(w.Number)
+        Assert.Equal({"x", "y"}, {w.x(0).Name, w.y(0).Name})
+        Assert.Equal(3, Chart(w).Series(0).Points.Count)
+        Run(f, "subplot(x,y,x,z)")
+        w = Opened(Of plugin.FormFPlot)()
+        ' Pairs are taken from the end, and series added from the last pair, each in its own area.
+        Assert.Equal({"z", "y"}, {w.y(0).Name, w.y(1).Name})
+        Assert.Equal(2, Chart(w).ChartAreas.Count)
+        Assert.Equal(Chart(w).ChartAreas(1).Name, Chart(w).Series(0).ChartArea)
+        Run(f, "fplot(g,x)")
+        w = Opened(Of plugin.FormFPlot)()
+        Assert.Equal("x^2", w.xyName(0))
+        Assert.Equal({{1.0, 4, 9}}, Grid(w.y(0)))
+    End Sub
+
+    <Fact>
+    Public Sub DataplotCountsValuesIntoBins()
+        Dim f = NewCalculator()
+        Run(f, "a=[1 3 2 5 4 6]") : Run(f, "b=[0 2 4 6]") : Run(f, "c=[2 1]") : Run(f, "d=[1]")
+        Run(f, "dataplot(a)")
+        Dim w = Opened(Of plugin.FormFPlot)()
+        Assert.Equal("a", w.x(0).Name)
+        Assert.Equal(6, Chart(w).Series(0).Points.Count)
+        Run(f, "dataplot(a,b)")
+        w = Opened(Of plugin.FormFPlot)()
+        Assert.Equal({{1.0, 3, 5}}, Grid(w.x(0)))
+        Assert.Equal({{1.0, 2, 2}}, Grid(w.x(1)))
+        Assert.Equal("c:矩阵变量里的数据不是由小到大排列的", Run(f, "dataplot(a,c)"))
+        Assert.Equal("d:矩阵变量里的数据不能少于2个", Run(f, "dataplot(a,d)"))
+    End Sub
+
+    <Fact>
+    Public Sub GeoplotDrawsCurveTangentAndNormal()
+        Dim f = NewCalculator()
+        Run(f, "h=""x^2""")
+        Run(f, "geoplot(h,1,3)")
+        Dim w = Opened(Of plugin.FormFPlot)()
+        Assert.Equal(3, w.y.Length)
+        ' Samples run from x0-10 = -9; the tangent at (1,1) has slope 2, the normal -1/2.
+        Assert.Equal(81, Grid(w.y(0))(0, 0), 6)
+        Assert.Equal(-19, Grid(w.y(1))(0, 0), 3)
+        Assert.Equal(6, Grid(w.y(2))(0, 0), 3)
+        Assert.Equal("第三个参数只能是1、2、3", Run(f, "geoplot(h,1,4)"))
+    End Sub
 End Class

@@ -246,8 +246,9 @@ Public Class DrawPlot3D
             SaveDialog.FileName = "Draw" & Now.Year.ToString & "_" & Now.Month.ToString & "_" & Now.Day.ToString & "_" & Environment.TickCount.ToString
             If SaveDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
                 bit.Save(SaveDialog.FileName)
-                ' This opens the saved file with the default program for its extension.
-                Process.Start(SaveDialog.FileName)
+                ' This opens the saved file with the default program for its extension, where one starts
+                ' (Mono starts none for a picture).
+                Try : Process.Start(SaveDialog.FileName) : Catch ex As ComponentModel.Win32Exception : End Try
             End If
         End If
     End Sub

@@ -4,6 +4,7 @@ Public Class DrawShow
     Dim bit As Bitmap
     Public x As Matrix()    'x 值
     Public y As Matrix()    'y 值
+    Public xyName As String() '曲线名称(符号函数作图时给出)
     Dim TypeDraw As Short   '绘制图形代号
     Dim bit_all As Image    '用于存储只含所画线的图片
     Dim NowP(1) As Integer
@@ -499,7 +500,7 @@ Public Class DrawShow
         If Dia.ShowDialog = DialogResult.OK Then
             ' bit is the plot as drawn by StartDraw or Draw3D, so the crosshair is not saved.
             bit.Save(Dia.FileName)
-            Process.Start(Dia.FileName)
+            Try : Process.Start(Dia.FileName) : Catch ex As ComponentModel.Win32Exception : End Try ' Mono opens no picture
         End If
     End Sub
 

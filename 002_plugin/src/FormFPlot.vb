@@ -65,7 +65,7 @@ Public Class FormFPlot
             z.ChartType = SeriesChartType.Spline
             ' The name comes from xyName(c) when that index exists and is not empty. Otherwise it
             ' is "视图" followed by c + 1.
-            If xyName.Length - 1 >= c Then
+            If xyName IsNot Nothing AndAlso xyName.Length - 1 >= c Then
                 If xyName(c) <> "" Then
                     z.Name = xyName(c)
                 Else
@@ -151,8 +151,7 @@ Public Class FormFPlot
             ' In this mode every series shares sk1.
             z.ChartArea = "sk1"
             z.ChartType = SeriesChartType.Spline
-            ' This is the same naming rule as in DrawMore, except that a Nothing xyName is also
-            ' handled here.
+            ' This is the same naming rule as in DrawMore.
             If xyName Is Nothing Then
                 z.Name = "视图" & (i + 1).ToString
             Else
@@ -237,8 +236,9 @@ w:
         If SD.ShowDialog = Windows.Forms.DialogResult.OK Then
             ' The image is always JPEG, whatever extension the user types.
             Chart1.SaveImage(SD.FileName, Imaging.ImageFormat.Jpeg)
-            ' Process.Start opens the saved file with the program associated with its extension.
-            Process.Start(SD.FileName)
+            ' Process.Start opens the saved file with the program associated with its extension, where
+            ' one starts (Mono starts none for a picture).
+            Try : Process.Start(SD.FileName) : Catch ex As ComponentModel.Win32Exception : End Try
         End If
     End Sub
 

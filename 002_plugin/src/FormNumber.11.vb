@@ -889,9 +889,9 @@ Partial Public Class FormNumber
             End If
         ElseIf comment = "polymatrix" Then '将多项式化为矩阵
             If temparray.Length = 1 Then
-                PolySymToMatrix(temparray(0), "x", name_)
+                If Not PolySymToMatrix(temparray(0), "x", name_) Then RichTextBox_math1.Text += vbCrLf + "非多项式句柄:" + temparray(0)
             ElseIf temparray.Length = 2 Then
-                PolySymToMatrix(temparray(0), temparray(1), name_)
+                If Not PolySymToMatrix(temparray(0), temparray(1), name_) Then RichTextBox_math1.Text += vbCrLf + "非多项式句柄:" + temparray(0)
             End If
         ElseIf comment = "searchxy" Then '多元函数矩阵中数值的查找
             If temparray.Length = 10 Then

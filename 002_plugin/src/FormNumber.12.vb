@@ -248,6 +248,7 @@ Partial Public Class FormNumber
         End If
         ' comment is reused as the status message, so exactly one line is always printed.
         Me.RichTextBox_math1.Text &= vbCrLf & comment
+        Me.RichTextBox_math1.SelectionStart = Me.RichTextBox_math1.TextLength
     End Sub
 
     Private Sub Plot3(ByVal x As String, ByVal y As String, ByVal z As String, ByVal Value_ As String, ByVal IsPlot3 As Boolean)

@@ -401,7 +401,7 @@ Partial Public Class FormNumber
         If Dialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
             ' Only the selection is saved, so with nothing selected the file is empty.
             My.Computer.FileSystem.WriteAllText(Dialog.FileName, RichTextBox_math1.SelectedText, False)
-            System.Diagnostics.Process.Start(Dialog.FileName)
+            Try : System.Diagnostics.Process.Start(Dialog.FileName) : Catch ex As ComponentModel.Win32Exception : End Try ' Mono opens no text file
         End If
     End Sub
 
@@ -412,7 +412,7 @@ Partial Public Class FormNumber
         Dialog.Filter = "*.txt|*.txt"
         If Dialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
             My.Computer.FileSystem.WriteAllText(Dialog.FileName, RichTextBox_math1.Text, False)
-            System.Diagnostics.Process.Start(Dialog.FileName)
+            Try : System.Diagnostics.Process.Start(Dialog.FileName) : Catch ex As ComponentModel.Win32Exception : End Try ' Mono opens no text file
         End If
     End Sub
 
@@ -749,7 +749,7 @@ Label_display:  RichTextBox_express.SelectionStart = RichTextBox_express.TextLen
             My.Computer.FileSystem.WriteAllText(Dialog.FileName, str, False)
             ' The file is opened with its default program only if it exists after writing.
             If My.Computer.FileSystem.FileExists(Dialog.FileName) Then
-                System.Diagnostics.Process.Start(Dialog.FileName)
+                Try : System.Diagnostics.Process.Start(Dialog.FileName) : Catch ex As ComponentModel.Win32Exception : End Try ' Mono opens no text file
             Else
                 MessageBox.Show("保存失败", "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             End If

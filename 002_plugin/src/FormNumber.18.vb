@@ -517,12 +517,12 @@ Partial Public Class FormNumber
 #End Region
 
     Private Sub 数的帝国ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles 数的帝国ToolStripMenuItem.Click
-        Process.Start("http://zh.numberempire.com/")
+        Try : Process.Start("http://zh.numberempire.com/") : Catch ex As ComponentModel.Win32Exception : End Try ' Mono opens no browser here
 
     End Sub
 
     Private Sub WolframToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles WolframToolStripMenuItem.Click
-        Process.Start("http://integrals.wolfram.com/index.jsp?expr=x%5E2*sin%28x%29*cos%28x%29*exp%28x%29&random=false")
+        Try : Process.Start("http://integrals.wolfram.com/index.jsp?expr=x%5E2*sin%28x%29*cos%28x%29*exp%28x%29&random=false") : Catch ex As ComponentModel.Win32Exception : End Try ' Mono opens no browser here
 
     End Sub
     ''' <summary>

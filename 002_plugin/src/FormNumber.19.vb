@@ -334,7 +334,7 @@ L0:
         End If
         Dim vk, vb As Double
         vk = CDbl(s)
-        s = RegReplace(f, "\b" & x & "\b", x0)
+        s = RegReplace(f, "\b" & x & "\b", "(" & x0 & ")")
         With sc
             s = .Eval(s)
         End With
@@ -347,7 +347,7 @@ L0:
             xx(0, Index) = xx(0, Index - 1) + 1
         Next
         For Index = 0 To 19
-            s = RegReplace(f, "\b" & x & "\b", xx(0, Index).ToString)
+            s = RegReplace(f, "\b" & x & "\b", "(" & xx(0, Index).ToString & ")")
             With sc
                 s = .Eval(s)
             End With

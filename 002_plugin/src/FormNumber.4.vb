@@ -211,7 +211,7 @@ Partial Public Class FormNumber
         fun += "ret_/=2" + vbCrLf
         fun += "Return ret_.ToString" + vbCrLf & "End Function"
         fun = RunCode(fun)
-        If fun = "" Then Return False
+        If fun = "" Then RichTextBox_math1.Text &= vbCrLf & "请检查积分表达式是否正确" : Return False
         RunComment3(fun, retname)
         Return True
     End Function

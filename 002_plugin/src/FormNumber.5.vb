@@ -698,6 +698,7 @@ Partial Public Class FormNumber
                 f = RegReplace(f, "\b" & x & "\b", "(-" & x & ")")
                 f = f.Replace("-(-" & x & ")", "+" & x)
                 f = f.Replace("+(-" & x & ")", "-" & x)
+                index = 0 ' the sum runs from -inf up to the finite lower limit, so its sign flips
             End If
 
         Else
@@ -720,9 +721,9 @@ Partial Public Class FormNumber
                 f = f.Replace("-(-" & x & ")", "+" & x)
                 f = f.Replace("+(-" & x & ")", "-" & x)
             End If
-            ' index 0 marks that the lower limit was the infinite one, which makes the sum's sign
-            ' flip at the end.
-            index = 0
+            ' index 0 makes the sum's sign flip at the end: for a lower limit of inf only, since after
+            ' the reflection for -inf the sum already runs from -inf up to the upper limit.
+            If index = 1 Then index = 0
         End If
 
 

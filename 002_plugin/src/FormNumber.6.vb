@@ -152,7 +152,7 @@ Partial Public Class FormNumber
         sc1 += vbCrLf & x & "=cos((2*i_+1)*temp_)"
         sc1 += vbCrLf & "ret_=ret_+" & f
         sc1 += vbCrLf & "Next"
-        sc1 += vbCrLf & "ret_*=A_"
+        sc1 += vbCrLf & "ret_*=A_*(" & b & "-" & a & ")/2"
         sc1 += vbCrLf & "Return ret_.ToString" & vbCrLf & "End Function"
         sc1 = RunCode(sc1)
         If sc1 = "" Then

@@ -299,7 +299,7 @@ Partial Public Class FormNumber
         Dim j As Integer = temp.IndexOf("=")
         ' Rejects a missing "=", a leading "=" and an empty right side.
         If j < 1 Or j = temp.Length - 1 Then Exit Sub
-        Dim name As String = Mid(temp, 1, j) : temp = Mid(temp, j + 2, temp.Length - j - 1)
+        Dim name As String = Mid(temp, 1, j).Trim : temp = Mid(temp, j + 2, temp.Length - j - 1)
         ' The stored expression has its spaces removed, while the echo keeps them.
         j = SymIndex(name) : SymsMath(1, j) = temp.Replace(" ", "") : RichTextBox_math1.Text += (vbCrLf + name + "=" + vbCrLf + ChrW(34) + temp + ChrW(34) + vbCrLf)
         RichTextBox_math1.SelectionStart = RichTextBox_math1.TextLength

@@ -477,7 +477,7 @@ Module Module_Math_CopyCode
     Function Ai(ByVal x As Double) As Double
         If x > 0 Then
             If x > 4 Then
-                x = Math.Exp(2 * Math.Sqrt(x * x * x) / 3) / (3.54490770181104 * Math.Sqrt(Math.Sqrt(x)))
+                x = Math.Exp(-2 * Math.Sqrt(x * x * x) / 3) / (3.54490770181104 * Math.Sqrt(Math.Sqrt(x)))
             Else
                 x = 5.06119827E-07 * x ^ 10 - 0.000012994346245 * x ^ 9 + 0.000142610607765 * x ^ 8 - 0.000835645394822 * x ^ 7 + 0.00245417070008 * x ^ 6 - 0.000472905476192 * x ^ 5 - 0.021275686478459 * x ^ 4 + 0.059065936257805 * x ^ 3 + 1.8997634313E-05 * x ^ 2 - 0.258820607471031 * x + 0.355028053612983
             End If
@@ -1856,7 +1856,7 @@ GGG:
 
 
     Public Function Diff1_Call(ByVal temp As Match) As String
-        If RegX.IsMatch(temp.Value) = False Then Return "0"
+        If RegX.IsMatch(temp.Value) = False Then Return If(temp.Value.EndsWith("+") Or temp.Value.EndsWith("-"), "0" & Mid(temp.Value, temp.Length), "0")
         Dim str As String = Mid(temp.Value, temp.Length, 1)
         If str = "+" Or str = "-" Then
             str = Mid(temp.Value, 1, temp.Length - 1)
@@ -1935,7 +1935,7 @@ GGG:
                                 ElseIf re3 = "cos" Then
                                     re2 += "*(-sin(" + temp1_1 + "))*("
                                 ElseIf re3 = "tan" Then
-                                    re2 += "/(-tan(" + temp1_1 + "))*("
+                                    re2 += "*cos(" + temp1_1 + ")^(-2)*("
                                 ElseIf re3 = "exp" Then
                                     re2 += "*" + strt.Value + "*("
                                 ElseIf re3 = "log" Then
@@ -1950,7 +1950,7 @@ GGG:
                                     End If
                                     re2 += "*(1-(" + temp1_1 + ")^2)^(-0.5)*("
                                 ElseIf re3 = "atan" Then
-                                    re2 += "/(1+(" + temp1_1 + ")^2*("
+                                    re2 += "/(1+(" + temp1_1 + ")^2)*("
                                 ElseIf re3 = "sqrt" Then
                                     re2 += "*0.5/(" + temp1_1 + ")^0.5*("
                                 ElseIf re3 = "sinh" Then
@@ -1987,7 +1987,7 @@ GGG:
 
             If re1.StartsWith("+") Then re1 = Mid(re1, 2, re1.Length - 1)
 
-            str = re1
+            If RegX8.Matches(re1).Count > 1 Then str = "(" + re1 + ")" Else str = re1
         End If
         If temp.Value.EndsWith("+") Then
             str += "+"
