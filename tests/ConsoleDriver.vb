@@ -4,11 +4,12 @@ Imports System.Reflection
 ''' Drives the calculator's matrix console as a user does: text typed at the end, then Enter.
 ''' </summary>
 Public Module ConsoleDriver
-    ''' <summary>The real main form, shown so that its Load handler runs.</summary>
-    Public Function NewCalculator() As plugin.FormNumber
+    ''' <summary>The real main form, shown so that its Load handler runs, with lines typed in it.</summary>
+    Public Function NewCalculator(ParamArray lines() As String) As plugin.FormNumber
         Dim f As New plugin.FormNumber
         f.Show()
         Application.DoEvents()
+        For Each l In lines : Run(f, l) : Next
         Return f
     End Function
 

@@ -1,17 +1,11 @@
 Public Class DecomposeTests
-    Private Shared Function Calc(ParamArray defs() As String) As plugin.FormNumber
-        Dim f = NewCalculator()
-        For Each d In defs : Run(f, d) : Next
-        Return f
-    End Function
-
     Private Shared Function R(f As plugin.FormNumber, line As String) As String
         Return Run(f, line).Replace(vbCr, "")
     End Function
 
     <Fact>
     Public Sub LuAndLu2()
-        Dim f = Calc("a=[4 3;6 3]", "b=[0 1;1 1]")
+        Dim f = NewCalculator("a=[4 3;6 3]", "b=[0 1;1 1]")
         Dim out = R(f, "lu(a)")
         Assert.Contains("l =", out)
         Assert.Contains("1.50000000000000     1.00000000000000 ]", out)
@@ -26,7 +20,7 @@ Public Class DecomposeTests
 
     <Fact>
     Public Sub QrAndQr2()
-        Dim f = Calc("a=[3 1;4 2]", "g=[1 2;3 4;5 6]")
+        Dim f = NewCalculator("a=[3 1;4 2]", "g=[1 2;3 4;5 6]")
         Dim out = R(f, "qr(a)")
         Assert.Contains("[ 0.60000000000000     -0.8000000000000", out)
         Assert.Contains("[ 5.00000000000000     2.20000000000000", out)
@@ -39,7 +33,7 @@ Public Class DecomposeTests
 
     <Fact>
     Public Sub CholeskySolveAndLlt()
-        Dim f = Calc("a=[4 1 2;1 5 3;2 3 6]", "b=[1;2;3]", "n=[0 1;1 0]", "c=[1;1]", "s=[1 2;2 1]", "h=[1 2 0;0 1 0;0 0 1]")
+        Dim f = NewCalculator("a=[4 1 2;1 5 3;2 3 6]", "b=[1;2;3]", "n=[0 1;1 0]", "c=[1;1]", "s=[1 2;2 1]", "h=[1 2 0;0 1 0;0 0 1]")
         For Each cmd In {"chol(a,b)", "chol2(a,b)"}
             Dim out = R(f, cmd)
             Assert.Contains("0.14285714285714", out)
@@ -55,7 +49,7 @@ Public Class DecomposeTests
 
     <Fact>
     Public Sub SvdAndSingularValues()
-        Dim f = Calc("g=[1 2;3 4;5 6]", "z=[0 0;0 0]")
+        Dim f = NewCalculator("g=[1 2;3 4;5 6]", "z=[0 0;0 0]")
         Dim out = R(f, "svd(g)")
         Assert.Contains("u =", out)
         Assert.Contains("s =" & vbLf & "[ 9.52551809156511     0.00000000000000" & vbLf & "  0.00000000000000     0.51430058065864" & vbLf & "  0.00000000000000     0.00000000000000 ]", out)
@@ -66,7 +60,7 @@ Public Class DecomposeTests
 
     <Fact>
     Public Sub HessenbergTridiagonalSchurJordan()
-        Dim f = Calc("a=[4 1 2;1 5 3;2 3 6]", "n=[0 1 0;0 0 1;1 0 0]", "k=[2 1;0 2]")
+        Dim f = NewCalculator("a=[4 1 2;1 5 3;2 3 6]", "n=[0 1 0;0 0 1;1 0 0]", "k=[2 1;0 2]")
         Assert.Contains("[ 4.00000000000000     -2.2360679774997", R(f, "hess(a)"))
         Dim out = R(f, "stm(a)")
         Assert.Contains("-2.2360679774997      8.20000000000000     1.40000000000000", out)
@@ -80,7 +74,7 @@ Public Class DecomposeTests
 
     <Fact>
     Public Sub EigenvaluesAndVectors()
-        Dim f = Calc("a=[4 1 2;1 5 3;2 3 6]", "n=[0 1 0;0 0 1;1 0 0]", "s=[2 1;1 2]", "g=[1 2;3 4;5 6]", "p=[1 -6 11 -6]", "q=[1 0 1]")
+        Dim f = NewCalculator("a=[4 1 2;1 5 3;2 3 6]", "n=[0 1 0;0 0 1;1 0 0]", "s=[2 1;1 2]", "g=[1 2;3 4;5 6]", "p=[1 -6 11 -6]", "q=[1 0 1]")
         Assert.Contains("[ -0.5000000000000      0.86602540000000" & vbLf & "  -0.5000000000000      -0.8660254000000" & vbLf & "  1.00000000000000     0.00000000000000 ]", R(f, "eig(n)"))
         Assert.Contains("[ -0.5000000000000      0.86600000000000", R(f, "eig(n,400,3)"))
         Assert.Equal("ans =" & vbLf & "[ 2.19439720000000" & vbLf & "  3.38677020000000" & vbLf & "  9.41883270000000 ]", R(f, "eigs(a)"))

@@ -1,11 +1,7 @@
 ''' <summary>Matrix library part 1, through the console: a=[...] then the command.</summary>
 Public Class MatrixCoreTests
     Private Shared Function Calc() As plugin.FormNumber
-        Dim f = NewCalculator()
-        For Each l In {"a=[1 2;3 4]", "b=[5 6;7 8]", "c=[1 2 3;4 5 6]", "q=[1 2;2 4]", "z=[1 0;0 2]"}
-            Run(f, l)
-        Next
-        Return f
+        Return NewCalculator("a=[1 2;3 4]", "b=[5 6;7 8]", "c=[1 2 3;4 5 6]", "q=[1 2;2 4]", "z=[1 0;0 2]")
     End Function
 
     <Fact>

@@ -1,15 +1,9 @@
 ''' <summary>Solvers, polynomials, fitting, interpolation and transforms typed at the matrix console.</summary>
 Public Class SolveTests
-    Private Shared Function Setup(ParamArray lines() As String) As plugin.FormNumber
-        Dim f = NewCalculator()
-        For Each l In lines : Run(f, l) : Next
-        Return f
-    End Function
-
     <Fact>
     Public Sub LinearSolversGiveTheSameSolution()
         ' 2x+y=3, x+3y=5: x=0.8, y=1.4.
-        Dim f = Setup("a=[2 1;1 3]", "b=[3;5]")
+        Dim f = NewCalculator("a=[2 1;1 3]", "b=[3;5]")
         For Each cmd In {"gauss", "cra", "cra2", "solve", "solve2", "bandwidth"}
             Dim out = Run(f, "x=" & cmd & "(a,b)")
             Assert.Contains("0.80000000000000", out)
@@ -25,7 +19,7 @@ Public Class SolveTests
     <Fact>
     Public Sub SparseSolvers()
         ' Tridiagonal rows [sub diag super]: 2x0+x1=1, x0+2x1+x2=2, x1+2x2+x3=3, x2+2x3=4.
-        Dim f = Setup("w=[0 2 1;1 2 1;1 2 1;1 2 0]", "r=[1;2;3;4]")
+        Dim f = NewCalculator("w=[0 2 1;1 2 1;1 2 1;1 2 0]", "r=[1;2;3;4]")
         Assert.Matches("0\.0+\s+1\.0+\s+0\.0+\s+2\.0+ \]", Run(f, "x=sptri3(w,r)"))
         ' Skyline storage of [4 1 0;1 4 1;0 1 4]: rows [4], [1 4], [1 4].
         Run(f, "v=[4;1;4;1;4]") : Run(f, "i=[0;1;3;5]") : Run(f, "b=[1;2;3]")
@@ -37,14 +31,14 @@ Public Class SolveTests
     <Fact>
     Public Sub LinearProgramming()
         ' max 3x1+5x2, x1<=4, 2x2<=12, 3x1+2x2<=18.
-        Dim f = Setup("a=[1 0;0 2;3 2]", "b=[4;12;18]", "z=[3 5]", "c=[-1;-1;-1]")
+        Dim f = NewCalculator("a=[1 0;0 2;3 2]", "b=[4;12;18]", "z=[3 5]", "c=[-1;-1;-1]")
         Dim out = Run(f, "r=linprog(a,b,z,c)")
         Assert.Contains("x1=2" & vbLf & "x2=6" & vbLf & "max=36", out.Replace(vbCr, ""))
     End Sub
 
     <Fact>
     Public Sub MatrixPolynomials()
-        Dim f = Setup("p=[1 -3 2]", "q=[1 1]", "g=[1 -1]")
+        Dim f = NewCalculator("p=[1 -3 2]", "q=[1 1]", "g=[1 -1]")
         Assert.Contains("p*q=x^3-2*x^2-x+2", Run(f, "y=polymul(p,q)"))
         Assert.Contains("p/q=x-4", Run(f, "y=polydiv(p,q)"))
         Assert.Contains("p%q=6", Run(f, "y=polymod(p,q)"))
@@ -55,7 +49,7 @@ Public Class SolveTests
 
     <Fact>
     Public Sub SymbolicPolynomials()
-        Dim f = Setup("sym f=x^3-3*x+2", "sym g=x^2+2*x-3")
+        Dim f = NewCalculator("sym f=x^3-3*x+2", "sym g=x^2+2*x-3")
         Assert.Contains("""x-1""", Run(f, "h=polyfactors(f,g)"))
         Assert.Contains("""x^5+2*x^4-6*x^3-4*x^2+13*x-6""", Run(f, "h=polymul(f,g)"))
         Assert.Contains("""x-2""", Run(f, "h=polydiv(f,g)"))
@@ -73,7 +67,7 @@ Public Class SolveTests
 
     <Fact>
     Public Sub FittingAndInterpolation()
-        Dim f = Setup("x=[1;2;3;4]", "y=[2;4;6;8.5]", "xi=[1 2 3]", "yi=[1 4 9]", "sx=[0;1;2;3;4]", "sy=[0;1;8;27;64]")
+        Dim f = NewCalculator("x=[1;2;3;4]", "y=[2;4;6;8.5]", "xi=[1 2 3]", "yi=[1 4 9]", "sx=[0;1;2;3;4]", "sy=[0;1;8;27;64]")
         Assert.Matches("""2\.15\*x-0\.250*\d?""", Run(f, "f=polyfit(x,y,1)"))
         Assert.Contains("+2.15*x""", Run(f, "l=linefit(x,y)"))
         Assert.Contains("6.25000000000000", Run(f, "z=interpl(xi,yi,2.5)"))
@@ -85,7 +79,7 @@ Public Class SolveTests
 
     <Fact>
     Public Sub Transforms()
-        Dim f = Setup("s=[1;2;3;4]")
+        Dim f = NewCalculator("s=[1;2;3;4]")
         For Each cmd In {"dft", "fft"}
             Assert.Matches("10\.0+\s+0\.0+\s+-2\.0+\s+2\.0+\s+-2\.0+\s+\S+\s+-2\.0+\s+-2\.0+ \]", Run(f, "g=" & cmd & "(s,4)"))
         Next
@@ -96,7 +90,7 @@ Public Class SolveTests
 
     <Fact>
     Public Sub RejectedInputs()
-        Dim f = Setup("s=[1 2;2 4]", "c=[3;7]", "k=[1 2 3;4 5 6]", "b=[1;2]", "w=[1 2 1;1 2 1;1 2 0]", "r=[1;2;3]",
+        Dim f = NewCalculator("s=[1 2;2 4]", "c=[3;7]", "k=[1 2 3;4 5 6]", "b=[1;2]", "w=[1 2 1;1 2 1;1 2 0]", "r=[1;2;3]",
                       "v=[4;1;-4;1;4]", "i=[0;1;3;5]", "x=[1;2]", "y=[1;4;9]", "sig=[1;2;3;4]")
         Assert.StartsWith("求解失败.请检查矩阵维数是否对应，或者矩阵是否非奇异", Run(f, "z=gauss(s,c)"))
         Assert.StartsWith("计算出错。请仔细检查矩阵。是否是行列式非0的方阵", Run(f, "z=cra(s,c)"))

@@ -4,11 +4,7 @@ Imports System.Text.RegularExpressions
 ''' <summary>Console sweep: special matrices and element operations, typed as a user types them.</summary>
 Public Class SweepMatrixTests
     Private Shared Function Calc() As plugin.FormNumber
-        Dim f = NewCalculator()
-        For Each l In {"a=[1 2;3 4]", "c=[1 2 3;4 5 6]", "v=[1 2 3]", "x=[1 2]", "b=[3 4]", "h=[-1.5 0.5;2.5 -3.7]"}
-            Run(f, l)
-        Next
-        Return f
+        Return NewCalculator("a=[1 2;3 4]", "c=[1 2 3;4 5 6]", "v=[1 2 3]", "x=[1 2]", "b=[3 4]", "h=[-1.5 0.5;2.5 -3.7]")
     End Function
 
     ''' <summary>The numbers of a result rounded to 4 places, rows split by ";": "[ 1.0000 2.5\n 3 4 ]" gives "1 2.5;3 4".</summary>

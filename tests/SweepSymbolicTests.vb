@@ -2,12 +2,6 @@ Imports System.Text.RegularExpressions
 
 ''' <summary>Symbolic, calculus and special-function commands typed at the matrix console.</summary>
 Public Class SweepSymbolicTests
-    Private Shared Function Calc(ParamArray lines() As String) As plugin.FormNumber
-        Dim f = NewCalculator()
-        For Each l In lines : Run(f, l) : Next
-        Return f
-    End Function
-
     ''' <summary>Runs line and checks the first number shown in brackets against want.</summary>
     Private Shared Sub Near(f As plugin.FormNumber, line As String, want As Double, Optional tol As Double = 0.000001)
         Dim out = Run(f, line)
@@ -19,7 +13,7 @@ Public Class SweepSymbolicTests
     <Fact>
     Public Sub SymbolicCommands()
         ' sym with spaces around "=" stores the name without them.
-        Dim f = Calc("sym g = x^4", "f=""x^3+2*x""", "p=""2*3+x*2""", "q=""x^2+y""", "w=""x^2-3*x+2""", "r=""1,2,3""",
+        Dim f = NewCalculator("sym g = x^4", "f=""x^3+2*x""", "p=""2*3+x*2""", "q=""x^2+y""", "w=""x^2-3*x+2""", "r=""1,2,3""",
                      "tn=""tan(x)""", "g2=""1-x*sin(x)""", "p2=""atan(x)""")
         Assert.Contains("""12*x^2""", Run(f, "diffn(g,2)"))
         Assert.Contains("""2+3*x^2""", Run(f, "diffs(f)"))
@@ -39,7 +33,7 @@ Public Class SweepSymbolicTests
 
     <Fact>
     Public Sub CalculusCommands()
-        Dim f = Calc("a=[1.4 2.6]", "h=""x^2-2""", "g1=""exp(-x^2)""", "v=[0.5]", "f1=""x^2+y^2-2""", "f2=""x-y""", "u=""x,y""")
+        Dim f = NewCalculator("a=[1.4 2.6]", "h=""x^2-2""", "g1=""exp(-x^2)""", "v=[0.5]", "f1=""x^2+y^2-2""", "f2=""x-y""", "u=""x,y""")
         Assert.Matches("1\.0+\s+3\.0+ \]", Run(f, "int(a)"))
         Near(f, "int(x^2,0,1)", 1 / 3)
         Near(f, "int(exp(x),-inf,1)", Math.E) ' Gauss-Laguerre after x -> 1-x
@@ -78,7 +72,7 @@ Public Class SweepSymbolicTests
 
     <Fact>
     Public Sub RejectedInputs()
-        Dim f = Calc("f=""x^3""", "h=""x^2-2""")
+        Dim f = NewCalculator("f=""x^3""", "h=""x^2-2""")
         For Each c In {
             "diff(f)|diff只接受2-5个参数", "diffs(f,x,1,2)|diffs只接受1-3个参数", "diffn(f,q)|错误的求导次数变量:q", "taylor(f,q)|非数字:q",
             "simple(f,2)|simple只接收一个参数.", "symvalue(f)|symvalue接收的参数个数必须大于1", "symvalue(f,q)|symvalue参数有问题:q",
