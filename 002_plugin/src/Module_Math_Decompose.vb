@@ -163,8 +163,8 @@ Module Module_Math_Decompose
 
     ''' <summary>奇异值分解A=USV'(单边雅可比法): U为m*m、S为m*n、V为n*n, mU、ms、mv返回各自的行数.</summary>
     Function Math_Matrix_SvdSplit(ByVal a(,) As Double, ByVal m As Integer, ByRef V(,) As Double, ByRef mv As Short, ByRef S(,) As Double, ByRef ms As Short, ByRef U(,) As Double, ByRef mU As Short) As Boolean
-        Dim n As Integer = a.Length \ m, i, j, k, p, q, sweep As Integer
-        Dim al, be, ga, c, sn, t, f As Double, rot As Boolean, w(,) As Double = a.Clone, sg(n - 1) As Double
+        Dim n As Integer = a.Length \ m, i, j, k, p, q As Integer
+        Dim t As Double, w(,) As Double = a.Clone, sg() As Double
         If m < n Then '行数少于列数时分解A', 再交换U与V
             ReDim w(n - 1, m - 1)
             For i = 0 To m - 1 : For j = 0 To n - 1 : w(j, i) = a(i, j) : Next : Next
@@ -173,29 +173,7 @@ Module Module_Math_Decompose
             For i = 0 To m - 1 : S(i, i) = w(i, i) : Next
             Return True
         End If
-        V = Dec_Eye(n)
-        For Each t In a : f += t * t : Next '模可忽略的列不再旋转
-        Do
-            rot = False : sweep += 1
-            If sweep > 100 Then Return False
-            For p = 0 To n - 2
-                For q = p + 1 To n - 1
-                    al = 0 : be = 0 : ga = 0
-                    For i = 0 To m - 1 : al += w(i, p) * w(i, p) : be += w(i, q) * w(i, q) : ga += w(i, p) * w(i, q) : Next
-                    If Abs(ga) > 0.000000000000001 * m * Sqrt(al * be) AndAlso Min(al, be) > 1.0E-30 * f Then
-                        rot = True
-                        t = (be - al) / (2 * ga)
-                        t = If(t < 0, -1, 1) / (Abs(t) + Sqrt(1 + t * t))
-                        c = 1 / Sqrt(1 + t * t) : sn = c * t
-                        Dec_Rot(w, p, q, c, sn) : Dec_Rot(V, p, q, c, sn)
-                    End If
-                Next
-            Next
-        Loop While rot
-        For j = 0 To n - 1 '各列的模即奇异值, 按降序交换各列
-            For i = 0 To m - 1 : sg(j) += w(i, j) * w(i, j) : Next
-            sg(j) = Sqrt(sg(j))
-        Next
+        sg = Jacobi(a, w, V) '各列的模即奇异值, 按降序交换各列
         For j = 0 To n - 1
             k = j
             For i = j + 1 To n - 1 : If sg(i) > sg(k) Then k = i

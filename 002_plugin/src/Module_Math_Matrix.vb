@@ -306,7 +306,7 @@ Module Module_Math_Matrix
         Return n
     End Function
     '单边雅可比法奇异值分解:把a的各列两两旋转至正交,得u=a*v(u的第j列长度即第j个奇异值),返回各奇异值
-    Private Function Jacobi(ByVal a(,) As Double, ByRef u(,) As Double, ByRef v(,) As Double) As Double()
+    Function Jacobi(ByVal a(,) As Double, ByRef u(,) As Double, ByRef v(,) As Double) As Double()
         Dim m As Integer = a.GetLength(0) - 1, n As Integer = a.GetLength(1) - 1, i, p, q, loop_ As Integer
         Dim x, y, z, t, c, sn As Double, e(n) As Double, done As Boolean
         u = a.Clone : ReDim v(n, n)
