@@ -19,7 +19,7 @@ Public Class PlotTests
         Assert.Equal("10 20", File.ReadAllText(p & "y"))
         Assert.Equal("1 2" & vbCrLf & "3 4" & vbCrLf & "5 6", File.ReadAllText(p & "z"))
         Assert.Equal("1|2", File.ReadAllText(p & "info"))
-        Dim w = plot3.Plot3.Open(p)
+        Dim w = CType(plot3.Plot3.Open(p), plugin.DrawPlot3D)
         Assert.Equal(3, w.DrawType)
         Assert.Equal({{1.0, 1}, {2, 2}, {3, 3}}, Grid(w.DataMatrix(0)))
         Assert.Equal({{10.0, 20}, {10, 20}, {10, 20}}, Grid(w.DataMatrix(1)))
@@ -29,7 +29,20 @@ Public Class PlotTests
         w.Close()
         Run(f, "contour(x,y,z,5)")
         Assert.Equal("0|5", File.ReadAllText(p & "info"))
-        Assert.Equal(2, plot3.Plot3.Open(p).DrawType)
+        Dim c = plot3.Plot3.Open(p)
+        c.Show()
+        Assert.NotNull(CType(c.Controls(0), PictureBox).Image)
+        c.Close()
+        ' z = x + y on a 3×3 grid, levels 4/3 and 8/3: three segments of the line x + y = level each.
+        Dim s = plot3.Plot3.Contour({0.0, 1, 2}, {0.0, 1, 2}, {{0.0, 1, 2}, {1, 2, 3}, {2, 3, 4}}, 2)
+        Assert.Equal(6, s.Count)
+        For Each q In s
+            Assert.Equal(If(s.IndexOf(q) < 3, 4 / 3, 8 / 3), q(0) + q(1), 9)
+            Assert.Equal(q(0) + q(1), q(2) + q(3), 9)
+            Assert.NotEqual(q(0), q(2))
+        Next
+        ' A saddle cell crosses the level on all four edges and gives two segments.
+        Assert.Equal(2, plot3.Plot3.Contour({0.0, 1}, {0.0, 1}, {{0.0, 1}, {1, 0}}, 1).Count)
     End Sub
 
     <Fact>
