@@ -60,7 +60,7 @@ Public Class DecomposeTests
 
     <Fact>
     Public Sub HessenbergTridiagonalSchurJordan()
-        Dim f = NewCalculator("a=[4 1 2;1 5 3;2 3 6]", "n=[0 1 0;0 0 1;1 0 0]", "k=[2 1;0 2]")
+        Dim f = NewCalculator("a=[4 1 2;1 5 3;2 3 6]", "n=[0 1 0;0 0 1;1 0 0]", "k=[2 1;0 2]", "d=[1 2 3;4 5 6]")
         Assert.Contains("[ 4.00000000000000     -2.2360679774997", R(f, "hess(a)"))
         Dim out = R(f, "stm(a)")
         Assert.Contains("-2.2360679774997      8.20000000000000     1.40000000000000", out)
@@ -68,6 +68,10 @@ Public Class DecomposeTests
         Assert.Equal("本函数只针对称矩阵", R(f, "stm(n)"))
         ' 实Schur型: 复特征值-0.5±0.866i对应2*2块
         Assert.Contains("[ -0.5000000000000      -0.8660254038000      0.00000000000000" & vbLf & "  0.86602540380000     -0.5000000000000", R(f, "schur(n)"))
+        ' The failure message is appended: the console is kept and the caret left at its end.
+        Assert.Equal("矩阵约当标准化出错,请仔细检查矩阵是否有误!", R(f, "jordan(d)"))
+        Assert.StartsWith("a=[4 1 2;1 5 3;2 3 6]", f.RichTextBox_math1.Text)
+        Assert.Equal(f.RichTextBox_math1.TextLength, f.RichTextBox_math1.SelectionStart)
         Assert.Contains("[ 2.00000000000000     1.00000000000000" & vbLf & "  0.00000000000000     2.00000000000000 ]", R(f, "jordan(k)"))
         Assert.Contains("-0.5+0.8660254038i", R(f, "jordan(n)"))
     End Sub

@@ -75,6 +75,9 @@ Public Class SolveTests
         Assert.Contains("15.6250000000000", Run(f, "s=spline(sx,sy,0,48,2.5)"))
         ' fit maps [0,2] to [-1,1]: x^3 becomes (x+1)^3.
         Assert.Matches("""1\.0+\d*\*x\^3\+3\.0+\d*\*x\^2\+", Run(f, "q=fit(x^3,0,2,3)"))
+        ' fit2's normal equations are built on [a,b]: the least-squares cubic of e^x on [-1,1].
+        Run(f, "g=""exp(x)""")
+        Assert.Matches("""0\.17\d*\*x\^3\+0\.53\d*\*x\^2\+0\.99\d*\*x\+0\.99\d*""", Run(f, "fit2(g,-1,1,3)"))
     End Sub
 
     <Fact>

@@ -12,8 +12,9 @@ Public Class SweepDataTests
         Dim f = NewCalculator()
         Run(f, "a=[1 2 3 4 5 6 7 8 9 10]")
         Assert.Contains("[ 0.00000000000000     -1.2000000000000 ]", Run(f, "b=datafeat(a)"))
-        Assert.Contains("[ 6.00000000000000 ]", Run(f, "q=dataquan(a)"))
-        Assert.Contains("[ 3.50000000000000 ]", Run(f, "q=dataquan(0.35,a)"))
+        ' p·n whole: the mean of the two middle values; else the value at its floor.
+        Assert.Contains("[ 5.50000000000000 ]", Run(f, "q=dataquan(a)"))
+        Assert.Contains("[ 4.00000000000000 ]", Run(f, "q=dataquan(0.35,a)"))
         Go(f, "x=[1 2 3 4 5]", "y=[2 4 5 4 5]")
         Assert.Contains("0.77459666924148", Run(f, "p=datapearson(x,y)"))
         Assert.Contains("0.73786478737262", Run(f, "s=dataspearman(x,y)"))

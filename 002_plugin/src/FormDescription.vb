@@ -50,6 +50,7 @@ Public Class FormDescription
             MessageBox.Show("请检查你的电脑是否已经连接到网络！", "失败")
         End Try
         ' Reached after success, Exit Try and Catch alike, so the button is always re-enabled.
+        Me.Button1.Text = "检测更新"
         Me.Button1.Enabled = True
     End Sub
 

@@ -208,13 +208,13 @@ Partial Public Class FormNumber
         d = q_d * a.Length
         ' CInt rounds half to even, so it can land above d, and the step back makes i the floor of
         ' d. Example: with 10 values and p 0.35, d is 3.5, CInt gives 4, i becomes 3, and the
-        ' result is (a(3)+a(2))/2.
+        ' result is a(3).
         i = CInt(d)
         If i > d Then i = i - 1
-        ' When p times the count is whole, the element at that 0-based index is taken. For
-        ' example, p 0.5 of 10 values gives a(5), the sixth smallest. Because p is below 1, i
-        ' stays inside the array.
-        If CDbl(i) = d Then
+        ' When p times the count is not whole, the element at its floor (0-based) is taken; when
+        ' it is whole, the mean of that element and the one before. For example, p 0.5 of 10
+        ' values gives (a(5)+a(4))/2. Because p is below 1, i stays inside the array.
+        If CDbl(i) <> d Then
             d = a(i)
         Else
             If i > 0 Then

@@ -342,8 +342,13 @@ Partial Public Class FormNumber
             RichTextBox_math1.Text += vbCrLf & "错误的数据参数:" & f
             Exit Sub
         End Try
-        Dim C(,) As Double = New Double(0, 0) {}
-        Hilbert(Q + 1, C)
+        ' Normal equations on [a,b]: C(i,j) is the integral of x^(i+j) from a to b.
+        Dim C(Q, Q) As Double
+        For I = 0 To Q
+            For j = 0 To Q
+                C(I, j) = (CDbl(b) ^ (I + j + 1) - CDbl(a) ^ (I + j + 1)) / (I + j + 1)
+            Next
+        Next
         Dim ret_() As String
         ReDim ret_(Q)
         S = "public function Main() as string"

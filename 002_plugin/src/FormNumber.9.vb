@@ -336,7 +336,8 @@ Partial Public Class FormNumber
                     ' the result with the input's row count.
                     If H1index < 1 Then
                         If H1index = 0 Then
-                            RichTextBox_math1.Text = "矩阵约当标准化出错,请仔细检查矩阵是否有误!"
+                            RichTextBox_math1.Text &= vbNewLine & "矩阵约当标准化出错,请仔细检查矩阵是否有误!"
+                            RichTextBox_math1.SelectionStart = RichTextBox_math1.TextLength
                         End If
                         Exit Sub
                     Else
