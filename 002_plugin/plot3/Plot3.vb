@@ -19,8 +19,9 @@ Public Module Plot3
         Dim lines() As String = IO.File.ReadAllLines(path & "z")
         Dim z(x.Length - 1, y.Length - 1) As Double, i, j, k As Integer
         For i = 0 To x.Length - 1
+            Dim row() As String = lines(i).Split(" "c)
             For j = 0 To y.Length - 1
-                z(i, j) = CDbl(lines(i).Split(" "c)(j))
+                z(i, j) = CDbl(row(j))
             Next
         Next
         Dim info() As String = IO.File.ReadAllText(path & "info").Split("|"c)
