@@ -27,6 +27,21 @@ Public Class PlotTests
         w.Show()
         Assert.NotNull(w.PictureBox1.Image)
         w.Close()
+        ' One depth value: every y is equal, so the depth has no range to scale by.
+        Run(f, "v=[10]") : Run(f, "c=[1;2;3]")
+        Run(f, "plot3(x,v,c)")
+        w = CType(plot3.Plot3.Open(p), plugin.DrawPlot3D)
+        w.Show()
+        Assert.NotNull(w.PictureBox1.Image)
+        w.Close()
+        ' The 2D view of values that are all equal is a flat line.
+        w = New plugin.DrawPlot3D With {.DrawType = 2}
+        ReDim w.DataMatrix(1)
+        w.DataMatrix(0) = New plugin.Matrix With {.m = 1} : w.DataMatrix(0).SetK({{1.0, 2, 3}})
+        w.DataMatrix(1) = New plugin.Matrix With {.m = 1} : w.DataMatrix(1).SetK({{5.0, 5, 5}})
+        w.Show()
+        Assert.NotNull(w.PictureBox1.Image)
+        w.Close()
         Run(f, "contour(x,y,z,5)")
         Assert.Equal("0|5", File.ReadAllText(p & "info"))
         Dim c = plot3.Plot3.Open(p)
@@ -76,6 +91,32 @@ Public Class PlotTests
         Run(f, "g=""x^2""") : Run(f, "plot(g,x)")
         Assert.Equal({{1.0, 4, 9}}, Grid(Opened(Of plugin.DrawShow)().y(0)))
         Assert.Equal("本函数使用出错.请使用help(plot)命令进行详细查询其用法", Run(f, "plot(x,w)"))
+        ' Bézier style on three points: the curve still runs across the picture.
+        Run(f, "plot(x,y)")
+        d = Opened(Of plugin.DrawShow)()
+        d.RadioButton4.Checked = True
+        Assert.Equal("贝塞尔线图形", d.Text)
+        Dim img = CType(d.PictureBox1.Image, Drawing.Bitmap)
+        Assert.Contains(Enumerable.Range(0, img.Height), Function(k) img.GetPixel(img.Width \ 2, k).ToArgb = Drawing.Color.Red.ToArgb)
+        d.Close()
+        ' Values that are all equal are drawn as a flat line.
+        Run(f, "c=[5 5 5]") : Run(f, "plot(x,c)")
+        d = Opened(Of plugin.DrawShow)()
+        Assert.False(d.IsDisposed)
+        Assert.NotNull(d.PictureBox1.Image)
+        d.Close()
+        ' Two series: the scale takes in a (0..10) and b (0..100), so the crosshair at mid height reads 50.
+        Run(f, "a=[0 10]") : Run(f, "b=[0 100]") : Run(f, "plot(a,b,x,y)")
+        d = Opened(Of plugin.DrawShow)()
+        d.CheckBox1.Checked = True
+        Assert.Equal(50, CDbl(d.TextBox_y.Text), 0)
+        ' With the crosshair shown the plot can still be saved.
+        Dim bit = CType(GetType(plugin.DrawShow).GetField("bit", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(d), Drawing.Bitmap)
+        Dim file = Path.GetTempFileName()
+        bit.Save(file, Drawing.Imaging.ImageFormat.Jpeg)
+        Assert.True(New FileInfo(file).Length > 0)
+        IO.File.Delete(file)
+        d.Close()
     End Sub
 
     <Fact>

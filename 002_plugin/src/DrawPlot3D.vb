@@ -58,9 +58,9 @@ Public Class DrawPlot3D
             For j = 0 To n
                 ' Data maps into [40, Width-60] horizontally and from Height-40 up to 40
                 ' vertically. In the 692×526 box, that is x 40..632 and y 486..40. Screen y grows
-                ' downward, hence the subtraction.
+                ' downward, hence the subtraction. Values that are all equal (y range 0) lie on the x axis.
                 X_Int(i, j) = ToTalValueY + CInt(x_change * x(i, j) / MaxX) '左上角为0,0
-                Y_Int(i, j) = Height - CInt(y_change * y(i, j) / MaxY)
+                Y_Int(i, j) = Height - CInt(y_change * y(i, j) / If(MaxY = 0, 1, MaxY))
 
             Next
         Next
@@ -88,7 +88,8 @@ Public Class DrawPlot3D
             graphic.DrawLine(Pens.Black, HelpX_3d - 6, HelpY_3d + 2, HelpX_3d, HelpY_3d)
             graphic.DrawLine(Pens.Black, HelpX_3d, HelpY_3d + 7, HelpX_3d, HelpY_3d)
             graphic.DrawString("y", New Font("宋体", 10), Brushes.Black, HelpX_3d + 3, HelpY_3d + 7)
-            ' Curves run along both indices, so together they form a wireframe mesh.
+            ' Curves run along both indices, so together they form a wireframe mesh. A single x or
+            ' depth value gives one-point "curves" in that direction, and they are not drawn.
             If IsCur Then
                 Dim ponints(m) As Point
                 For j = 0 To n
@@ -96,7 +97,7 @@ Public Class DrawPlot3D
                         ponints(i).X = X_Int(i, j)
                         ponints(i).Y = Y_Int(i, j)
                     Next
-                    graphic.DrawCurve(ColorSelect, ponints)
+                    If m > 0 Then graphic.DrawCurve(ColorSelect, ponints)
                 Next
                 ' The buffer is resized from m+1 to n+1 points for the second direction.
                 ReDim ponints(n)
@@ -105,7 +106,7 @@ Public Class DrawPlot3D
                         ponints(j).X = X_Int(i, j)
                         ponints(j).Y = Y_Int(i, j)
                     Next
-                    graphic.DrawCurve(ColorSelect, ponints)
+                    If n > 0 Then graphic.DrawCurve(ColorSelect, ponints)
                 Next
             Else
                 For i = 0 To m   '先列后行,i开始循环
@@ -132,6 +133,8 @@ Public Class DrawPlot3D
                 graphic.DrawLines(ColorSelect, ponts)
             End If
         End If
+        graphic.Dispose()
+        If PictureBox1.Image IsNot Nothing Then PictureBox1.Image.Dispose() '上一幅图
         PictureBox1.Image = bit
     End Sub
     Private Sub GetMaxXandMaxY()
@@ -186,8 +189,9 @@ Public Class DrawPlot3D
         MaxY -= MinY
         ''获取每个值与坐标的比例
         Dim xToChange, yToChange As Double  '都是计算的中间变量,因为绘图是相对原来的分辨率会绘的最大一点的
-        xToChange = (PictureBox1.Width - 80) / MaxX
-        yToChange = (PictureBox1.Height - 80) / MaxY
+        ' A zero range (all x or all depths equal) is scaled as a range of 1.
+        xToChange = (PictureBox1.Width - 80) / If(MaxX = 0, 1, MaxX)
+        yToChange = (PictureBox1.Height - 80) / If(MaxY = 0, 1, MaxY)
 
         Dim Helpx_Draw As Double
         Dim ylength As Double
@@ -245,7 +249,7 @@ Public Class DrawPlot3D
             SaveDialog.Title = "请填写保存的路径"
             SaveDialog.FileName = "Draw" & Now.Year.ToString & "_" & Now.Month.ToString & "_" & Now.Day.ToString & "_" & Environment.TickCount.ToString
             If SaveDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
-                bit.Save(SaveDialog.FileName)
+                bit.Save(SaveDialog.FileName, Imaging.ImageFormat.Jpeg)
                 ' This opens the saved file with the default program for its extension, where one starts
                 ' (Mono starts none for a picture).
                 Try : Process.Start(SaveDialog.FileName) : Catch ex As ComponentModel.Win32Exception : End Try
@@ -370,6 +374,7 @@ Public Class DrawPlot3D
     End Sub
     ''添加文本
     Public Sub DrawText(ByVal xy As String, ByVal text As String)
+        If bit Is Nothing Then Exit Sub '还没有绘出图
         ' xy must be "x,y" with integer parts. They are converted implicitly.
         Dim xys() As String = xy.Split(","c)
         Dim x, y As Integer

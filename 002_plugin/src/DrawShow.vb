@@ -226,7 +226,7 @@ Public Class DrawShow
         Next
 
         u = x.Length
-        While u > 2         '获取总个数（因为3个及3个以上才较为准确）
+        While u > 1         '其余各组（第0组上面已求过）
             u -= 1
             x(u).GetK(x_)   '获取信息
             y(u).GetK(y_)
@@ -257,9 +257,11 @@ Public Class DrawShow
         withh = PictureBox1.Width - 40
         v = PictureBox1.Height - 40     '减少回收
         ' From here on Max_x and Max_y hold the ranges, not the maxima. Drawp depends on this when
-        ' it turns a pixel back into a value.
+        ' it turns a pixel back into a value. A zero range (all values equal) is taken as 1.
         Max_x -= Min_x
         Max_y -= Min_y
+        If Max_x = 0 Then Max_x = 1
+        If Max_y = 0 Then Max_y = 1
 
         u = x.Length        '获取总个数
         ReDim Mp_(0)
@@ -304,8 +306,13 @@ Public Class DrawShow
                 g.DrawCurve(Pens.Red, Mp_)  '曲线
             ElseIf TypeDraw = 2 Then
                 ' DrawBeziers needs 3k+1 points, so the trailing points are cut off. For example,
-                ' 9 points give (9-4) Mod 3 = 2, then i = 6, which keeps 7 points. With fewer than
-                ' 4 points the Mod result is zero or negative, so nothing is cut.
+                ' 9 points give (9-4) Mod 3 = 2, then i = 6, which keeps 7 points. Fewer than 4
+                ' points are first made up to 4 by repeating the last one.
+                If Mp_.Length < 4 Then
+                    i = Mp_.Length - 1
+                    ReDim Preserve Mp_(3)
+                    For j = i + 1 To 3 : Mp_(j) = Mp_(i) : Next
+                End If
                 i = (Mp_.Length - 4) Mod 3
                 If i > 0 Then
                     i = Mp_.Length - i - 1
@@ -334,6 +341,9 @@ Public Class DrawShow
         ElseIf TypeDraw = 5 Then
 
         End If
+        g.Dispose()
+        ' The image replaced is released, unless the crosshair keeps it in bit_all.
+        If PictureBox1.Image IsNot Nothing AndAlso PictureBox1.Image IsNot bit_all Then PictureBox1.Image.Dispose()
         PictureBox1.Image = bit     '确保图像第一时间显示于窗体上
     End Sub
 
@@ -375,6 +385,7 @@ Public Class DrawShow
             bitt = New Bitmap(PictureBox1.Image)
             PictureBox1.Image.Dispose()      '避免重负
             bit_all = bitt                  '先赋值引用不会增加内存，再PictureBox1.Image = bit_all 不在增加内存
+            bit = bitt                      'the image disposed above was bit, so the save takes the copy
             PictureBox1.Image = bitt
             NowP(0) = PictureBox1.Width \ 2
             NowP(1) = PictureBox1.Height \ 2
@@ -427,6 +438,9 @@ Public Class DrawShow
         gr = Graphics.FromImage(bit__)
         gr.DrawLine(Pens.GreenYellow, 0, p(1), PictureBox1.Width, p(1))      '绘制X轴线
         gr.DrawLine(Pens.GreenYellow, p(0), 0, p(0), PictureBox1.Height)     '绘制Y轴线
+        gr.Dispose()
+        ' The previous crosshair picture is released; the plot itself (bit, bit_all) is kept.
+        If PictureBox1.Image IsNot bit_all AndAlso PictureBox1.Image IsNot bit Then PictureBox1.Image.Dispose()
         PictureBox1.Image = bit__
 
         p_(0) = p(0)    '对应坐标的处理
@@ -499,7 +513,7 @@ Public Class DrawShow
         Dia.Filter = "*.jpg|*.jpg"
         If Dia.ShowDialog = DialogResult.OK Then
             ' bit is the plot as drawn by StartDraw or Draw3D, so the crosshair is not saved.
-            bit.Save(Dia.FileName)
+            bit.Save(Dia.FileName, Imaging.ImageFormat.Jpeg)
             Try : Process.Start(Dia.FileName) : Catch ex As ComponentModel.Win32Exception : End Try ' Mono opens no picture
         End If
     End Sub
