@@ -100,6 +100,33 @@ Public Class PlotTests
     End Sub
 
     <Fact>
+    Public Sub FplotAndSubplotWindowsCloseOnPairsOfUnequalSize()
+        Dim a As New plugin.Matrix With {.m = 1} : a.SetK(New Double(,) {{1, 2, 3}})
+        Dim b As New plugin.Matrix With {.m = 1} : b.SetK(New Double(,) {{1, 2}})
+        Dim c As New plugin.Matrix With {.m = 3} : c.SetK(New Double(,) {{1}, {2}, {3}})
+        ' An error in the window's Load reaches Application.ThreadException.
+        Dim err As Exception = Nothing
+        Dim h As Threading.ThreadExceptionEventHandler = Sub(s, e) err = e.Exception
+        AddHandler Application.ThreadException, h
+        Try
+            ' Merged: element counts differ, then first dimensions differ; the window says so and closes.
+            For Each y In {b, c}
+                Dim p As New plugin.FormFPlot With {.Number = True, .x = {a}, .y = {y}}
+                Assert.Equal("出错了", Dialog(Sub() p.Show()))
+                Assert.True(p.IsDisposed)
+            Next
+            ' Split: a pair whose sizes differ, and more x matrices than y; the window closes.
+            For Each p In {New plugin.FormFPlot With {.x = {a}, .y = {b}}, New plugin.FormFPlot With {.x = {a, a}, .y = {a}}}
+                p.Show()
+                Assert.True(p.IsDisposed)
+            Next
+        Finally
+            RemoveHandler Application.ThreadException, h
+        End Try
+        Assert.Null(err)
+    End Sub
+
+    <Fact>
     Public Sub DataplotCountsValuesIntoBins()
         Dim f = NewCalculator()
         Run(f, "a=[1 3 2 5 4 6]") : Run(f, "b=[0 2 4 6]") : Run(f, "c=[2 1]") : Run(f, "d=[1]")

@@ -322,18 +322,20 @@ Public Class Form1
             p = path & temp.FullPath & ".sk"
             f = My.Computer.FileSystem.ReadAllText(p)
 
-            ' The needle is escaped the same way as the text, so it is found at its position in
-            ' the escaped text.
+            ' The needle is escaped the same way as the text, and looked for from where the text
+            ' before the match ends once escaped, so a needle such as "lt" or "sp" is not found
+            ' inside the escape of a "<" or a space before the match.
             SearchText = SearchText.Replace("&", "&amp;") '处理特殊字符
             SearchText = SearchText.Replace("<", "&lt;")
             SearchText = SearchText.Replace(">", "&gt;")
             SearchText = SearchText.Replace(" ", "&nbsp")
+            i = Mid(f, 1, i).Replace("&", "&amp;").Replace("<", "&lt;").Replace(">", "&gt;").Replace(" ", "&nbsp").Length
             f = f.Replace("&", "&amp;") '处理特殊字符
             f = f.Replace("<", "&lt;")
             f = f.Replace(">", "&gt;")
             f = f.Replace(" ", "&nbsp")
 
-            i = f.ToLower.IndexOf(SearchText)
+            i = f.ToLower.IndexOf(SearchText, i)
             If i > -1 Then
                 ' i is zero-based and Mid is one-based. Example: f = "abcdef" with needle "cd"
                 ' gives i = 2, so "ab" plus the highlighted "cd"; then i = 4 and the rest is

@@ -35,6 +35,8 @@ Public Class FormDescription
             Dim list2() As String = (Mid(Me.Text, i + 2, Me.Text.Length - i - 1)).Split(".")
 
             For i = 0 To 3 Step 1
+                ' A smaller part decides as well: the server's version is then the older one.
+                If Val(list1(i)) < Val(list2(i)) Then Exit For
                 If Val(list1(i)) > Val(list2(i)) Then
                     If MessageBox.Show("本程序已经更新到版本V " & Webcode & vbCrLf & "是否去下载?", "更新", MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.Yes Then
                         Process.Start("http://downloads.example/calculator")
@@ -42,8 +44,8 @@ Public Class FormDescription
                     Exit For
                 End If
             Next
-            ' i reaches 4 only when the loop ends without Exit For.
-            If i = 4 Then
+            ' i reaches 4 when the versions are equal; a smaller part left the loop before it.
+            If i = 4 OrElse Val(list1(i)) < Val(list2(i)) Then
                 MessageBox.Show("您当前用的已经是最新版本.", "V" & list2(0) & "." & list2(1) & "." & list2(2) & "." & list2(3))
             End If
         Catch ex As Exception

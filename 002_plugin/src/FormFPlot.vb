@@ -16,7 +16,7 @@ Public Class FormFPlot
             Open()
             '多组数据绘图
         Else
-            If x.Length <> y.Length Then Me.Dispose()
+            If x.Length <> y.Length Then Me.Dispose() : Exit Sub
             ii = x.Length
             While ii > 1
                 ii = ii - 1
@@ -47,10 +47,10 @@ Public Class FormFPlot
             c = c - 1
 
 
-            If x(c).m <> y(c).m Then Me.Dispose()
+            If x(c).m <> y(c).m Then Me.Dispose() : Exit Sub
             x(c).GetK(m)
             y(c).GetK(n)
-            If m.Length <> n.Length Then Me.Dispose()
+            If m.Length <> n.Length Then Me.Dispose() : Exit Sub
 
             b = x(c).m
             ' x(c).m is used as the first dimension and the second comes from the element count.
@@ -140,12 +140,14 @@ Public Class FormFPlot
             If x(i).m <> y(i).m Then
                 MessageBox.Show("数据对应有误", "出错了", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Me.Dispose()
+                Exit Sub
             End If
             x(i).GetK(m)
             y(i).GetK(n)
             If m.Length <> n.Length Then
                 MessageBox.Show("数据对应有误", "出错了", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Me.Dispose()
+                Exit Sub
             End If
             z = New Series
             ' In this mode every series shares sk1.
@@ -540,10 +542,14 @@ w:
         While i > 0
             i = i - 1
             ' An empty part from a leading or trailing "|" leaves that series' name unchanged. For
-            ' example, "|a" renames only Series(1).
+            ' example, "|a" renames only Series(1). So does a name another series already holds,
+            ' since series names are unique and the chart refuses it.
             If s_(i) = "" Then Continue While
 
-            Chart1.Series(i).Name = s_(i)
+            Try
+                Chart1.Series(i).Name = s_(i)
+            Catch ex As ArgumentException
+            End Try
         End While
         Chart1.Update()
     End Sub
