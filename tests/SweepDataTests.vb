@@ -39,6 +39,8 @@ Public Class SweepDataTests
         Go(f, "p1=[0 0 0]", "p2=[1 0 0]", "q1=[0 1 0]", "u1=[0 0 1]", "c1=[1 0 1]", "d1=[1 1 0]")
         Assert.Contains("[ 1.00000000000000     1.00000000000000     1.00000000000000 ]",
                         Go(f, "s1=[1 1 1]", "s2=[3 3 1]", "t1=[0 2 1]", "t2=[2 0 1]", "r=geolineinter(s1,s2,t1,t2)"))
+        ' The x-axis and its parallel through (0,1,0) do not meet.
+        Assert.Equal("2直线没有交点", Go(f, "e1=[1 1 0]", "r=geolineinter(p1,p2,q1,e1)"))
         Assert.Contains("0.78539816339744", Run(f, "an=geolineangle(p2,d1)"))
         ' x-axis and the line through (0,0,1),(0,1,0): 1/sqrt(2).
         Assert.Contains("0.70710678118654", Run(f, "ds=geolinespace(p1,p2,u1,q1)"))
@@ -46,6 +48,7 @@ Public Class SweepDataTests
         Run(f, "pl=[0 0 1 -2]")
         Assert.Contains("0.78539816339744", Run(f, "an=geolpangle(p1,c1,pl)"))
         Assert.Contains("[ 2.00000000000000     0.00000000000000     2.00000000000000 ]", Run(f, "r=geolpinter(p1,c1,pl)"))
+        Assert.Equal("u1 变量的维数必须是1*4的.", Run(f, "r=geolpinter(p1,c1,u1)"))
         Assert.Contains("[ 3.00000000000000     0.00000000000000     0.00000000000000 ]", Run(f, "r=geolsinter(p1,p2,x^2+y^2+z^2-9)"))
         Assert.Contains("[ 1.15470053837925 ]", Go(f, "pn=[1 1 1 0]", "d=geoppspace(c1,pn)"))
         Assert.Contains("[ 1.41421356237310 ]", Run(f, "d=geoplspace(c1,p1,q1)"))
@@ -61,6 +64,10 @@ Public Class SweepDataTests
         Dim o = Go(f, "x=[1 0]", "y=[0 1]", "p=transf(x,y,0)")
         Assert.Contains("px =" & vbCrLf & "[ 1.00000000000000     0.00000000000000 ]", o)
         Assert.Contains("py =", o)
+        ' The angle is in radians: pi turns both points half round.
+        o = Run(f, "p=transf(x,y,pi)")
+        Assert.Contains("px =" & vbCrLf & "[ -1.0000000000000 ", o)
+        Assert.Contains("-1.0000000000000 ]", o)
     End Sub
 
     <Fact>

@@ -423,10 +423,7 @@ Partial Public Class FormNumber
                 Math1(m).GetK(m_z)
             End If
         End If
-        ' Each angle is divided by PI before Sin and Cos are taken.
-        yj = yj / Math.PI
-        xj = xj / Math.PI
-        zj = zj / Math.PI
+        ' Each angle is in radians, as Sin and Cos take it.
         ' m1, m2 and m3 stay 0 for an omitted coordinate, and 0 marks it as absent below. The
         ' rotations run in the order xy, xz, yz. Each one uses the values already rotated by the
         ' previous one, so changing the order changes the result.

@@ -105,6 +105,11 @@ Partial Public Class FormNumber
                         Unit1(i, 1) = F(i, 1)
                         Unit(i, 0) = -F(i, 2)
                     Next i
+                    ' Rank 2 with parallel d1 and d2 means two parallel, distinct lines.
+                    If Math_Matrix_Rank(Unit1, 10) = 1 Then
+                        par1 = "2直线没有交点"
+                        GoTo 10000
+                    End If
 
                     Math_Matrix_Pinv(Unit1, F)
                     Math_Matrix_Mul(F, Unit, 3, Unit1)
@@ -330,7 +335,7 @@ Partial Public Class FormNumber
                     GoTo 10001
                 End If
                 Math1(i).GetK(Unit2)
-                If Unit2.Length <> 4 And Math1(i).m < 0.1 Then
+                If Unit2.Length <> 4 Or Math1(i).m <> 1 Then
                     point1 = f + " 变量的维数必须是1*4的."
                     GoTo 10000
                 End If
