@@ -74,6 +74,11 @@ Public Class DecomposeTests
         Assert.Equal(f.RichTextBox_math1.TextLength, f.RichTextBox_math1.SelectionStart)
         Assert.Contains("[ 2.00000000000000     1.00000000000000" & vbLf & "  0.00000000000000     2.00000000000000 ]", R(f, "jordan(k)"))
         Assert.Contains("-0.5+0.8660254038i", R(f, "jordan(n)"))
+        ' Diagonalizable repeated eigenvalues: the identity stays itself; [2 1 0;0 2 0;0 0 2] has blocks 2 and 1.
+        Run(f, "w=[1 0;0 1]")
+        Assert.Contains("[ 1.00000000000000     0.00000000000000" & vbLf & "  0.00000000000000     1.00000000000000 ]", R(f, "jordan(w)"))
+        Run(f, "w=[2 1 0;0 2 0;0 0 2]")
+        Assert.Contains("  0.00000000000000     2.00000000000000     0.00000000000000" & vbLf & "  0.00000000000000     0.00000000000000     2.00000000000000 ]", R(f, "jordan(w)"))
     End Sub
 
     <Fact>

@@ -26,6 +26,23 @@ Public Class SolveTests
         Dim out = Run(f, "x=spvarbandw(v,i,b)")
         Assert.Contains("0.17857142857142", out)
         Assert.Contains("0.67857142857142", out)
+        ' [1 1 1;1 1 0;1 0 1]*x=[6;3;4]: eliminating with row 1 fills in row 2's column 3 and row 3's column 2.
+        Run(f, "v=[1 1 1 1 1 1 1]") : Run(f, "c=[1 2 3 1 2 1 3]") : Run(f, "r=[1 1 1 2 2 3 3]") : Run(f, "b=[6;3;4]")
+        Assert.Matches("1\.0+\s+2\.0+\s+3\.0+ \]", Run(f, "x=spsolve(v,c,r,b)"))
+        Assert.Contains("[ 3.00000000000000 ]", Run(f, "k=sprank(v,c,r)"))
+        ' [1 1;1 0] needs the same fill-in; [1 2 3;4 5 6] has more columns than rows; [0 1;0 1] has no pivot in column 1.
+        Run(f, "v=[1 1 1]") : Run(f, "c=[1 2 1]") : Run(f, "r=[1 1 2]")
+        Assert.Contains("[ 2.00000000000000 ]", Run(f, "k=sprank(v,c,r)"))
+        Run(f, "v=[1 2 3 4 5 6]") : Run(f, "c=[1 2 3 1 2 3]") : Run(f, "r=[1 1 1 2 2 2]")
+        Assert.Contains("[ 2.00000000000000 ]", Run(f, "k=sprank(v,c,r)"))
+        Run(f, "v=[1 1]") : Run(f, "c=[2 2]") : Run(f, "r=[1 2]")
+        Assert.Contains("[ 1.00000000000000 ]", Run(f, "k=sprank(v,c,r)"))
+        ' Rows out of order: the rank fails and says so.
+        Run(f, "r=[2 1]")
+        Assert.Equal("运算出错.请仔细检查稀疏矩阵求解格式是否正确.", Run(f, "k=sprank(v,c,r)"))
+        ' x0+x1=2 and a second row with no entries: the free unknown is 1.
+        Run(f, "c=[1 2]") : Run(f, "r=[1 1]") : Run(f, "b=[2;0]")
+        Assert.Matches("1\.0+\s+1\.0+ \]", Run(f, "x=spsolve(v,c,r,b)"))
     End Sub
 
     <Fact>

@@ -31,6 +31,11 @@ Public Class SweepDataTests
         Assert.Contains("[ 36.0000000000000" & vbCrLf & "  64.0000000000000" & vbCrLf & "  100.000000000000 ]", Run(f, "m=mechmoi(p,q)"))
         ' Axis through (1,0) and (0,1): x+y=1 gives 50, its normal through (1,0) gives 14.
         Assert.Contains("[ 50.0000000000000" & vbCrLf & "  14.0000000000000", Go(f, "dx=[1 0]", "dy=[0 1]", "m=mechmoi(p,q,dx,dy)"))
+        ' Concave: the triangle (0,0),(4,0),(0,4) less the notch (4,0),(1,1),(0,4).
+        Go(f, "p=[4 1 0 0]", "q=[0 1 4 0]")
+        Assert.Contains("[ 4.00000000000000 ]", Run(f, "ar=pgarea(p,q)"))
+        Assert.Contains("[ 1.00000000000000" & vbCrLf & "  1.00000000000000 ]", Run(f, "ce=pgcent(p,q)"))
+        Assert.Contains("[ 7.33333333333333" & vbCrLf & "  7.33333333333333" & vbCrLf & "  14.6666666666667 ]", Run(f, "m=mechmoi(p,q)"))
     End Sub
 
     <Fact>

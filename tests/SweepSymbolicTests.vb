@@ -64,6 +64,7 @@ Public Class SweepSymbolicTests
         Near(f, "ai(5)", 0.000108344, 0.000002) ' exp(-2/3*x^1.5)/(2*sqrt(pi)*x^0.25)
         Near(f, "sinint(1)", 0.9460831)
         Near(f, "cosint(1)", 0.3374039)
+        Near(f, "cosint(1,2)", 0.4229808 - 0.3374039) ' Ci(2)-Ci(1)
         Near(f, "studis(2,5)", 0.8980605) ' P(|t|<2)
         Near(f, "x2dis(2,3)", 0.4275933)
         Near(f, "fdis(1,2,4)", 4 / 9) ' P(F>1)

@@ -247,6 +247,9 @@ Partial Public Class FormNumber
             If Math_Matrix_Sparse_Rank(data, col, row, b(0), b1) Then
                 ' The rank is stored as a 1x1 matrix.
                 ReDim rp(0, 0) : rp(0, 0) = b1 : m = 1
+            Else
+                RichTextBox_math1.Text += vbCrLf & "运算出错.请仔细检查稀疏矩阵求解格式是否正确."
+                Exit Sub
             End If
         ElseIf IsRank = 0 Then '求解线性方程
             ReDim b_1(0, 0)
@@ -519,14 +522,14 @@ Partial Public Class FormNumber
     ''' ret holding the real Jordan form.
     ''' </summary>
     Private Function Jordan(ByVal k(,) As Double, ByVal m As Integer, ByRef ret(,) As Double) As Short
-        Dim bl(,) As Double, i As Integer, s As String, j As Integer
+        Dim bl(,) As Double, i As Integer, s As String, j As Integer, a(,) As Double = k
         If m * m <> k.Length Then
             Return 0
         End If
         ReDim bl(0, 0)
         If Math_Matrix_EigenValue(k, m, 1000, 10, bl, False) Then
             ' From here on, k is read as m rows of eigenvalues: column 0 holds the real part and
-            ' column 1 the imaginary part.
+            ' column 1 the imaginary part. a keeps the matrix.
             Int2(bl, m, k)
         Else
             Return 0
@@ -581,26 +584,49 @@ Partial Public Class FormNumber
             ret(i, i) = k(i, 0)
         Next
         ' k(0,0) is reused to hold the value of the current run, and j marks where the run starts.
-        ' Each run of exactly equal diagonal values is joined into one block by putting 1 on the
-        ' superdiagonal. For example, diagonal [2,2,3] sets only ret(0,1) = 1.
+        ' Each run of exactly equal diagonal values gets the 1s of its Jordan blocks on the
+        ' superdiagonal. For example, [2 1;0 2] gives ret(0,1) = 1, and the identity none.
         j = -1
         For i = 0 To m
             If j = -1 Then
                 k(0, 0) = ret(i, i) : j = i
             ElseIf ret(i, i) <> k(0, 0) Then
-                While j < (i - 1)
-                    ret(j, j + 1) = 1 : j += 1
-                End While
+                JordanBlocks(a, ret, j, i - 1)
                 j = i
                 k(0, 0) = ret(i, i)
             End If
         Next
         ' Closes the final run, which the loop above leaves open.
-        While j < m
-            ret(j, j + 1) = 1 : j += 1
-        End While
+        JordanBlocks(a, ret, j, m)
         Return 1
     End Function
+
+    ''' <summary>
+    ''' Puts the 1s of the Jordan blocks of the eigenvalue on rows s..e of ret on the superdiagonal,
+    ''' largest block first. With N = a - ret(s,s)*I, d(t) = rank(N^(t-1)) - rank(N^t) blocks are at
+    ''' least t long.
+    ''' </summary>
+    Private Sub JordanBlocks(ByVal a(,) As Double, ByVal ret(,) As Double, ByVal s As Integer, ByVal e As Integer)
+        Dim n As Integer = a.GetLength(0), nt(,) As Double = a.Clone, p(,) As Double, d(e - s + 2) As Integer, t, r, b As Integer
+        For t = 0 To n - 1 : nt(t, t) -= ret(s, s) : Next
+        p = nt.Clone : r = n
+        For t = 1 To e - s + 1
+            d(t) = r - Math_Matrix_Rank(p, 8) : r -= d(t)
+            Math_Matrix_Mul(p, nt, n, p)
+        Next
+        ' Block b is as long as the number of t with d(t) >= b.
+        For b = 1 To d(1)
+            r = 0
+            For t = 1 To e - s + 1
+                If d(t) >= b Then r += 1
+            Next
+            For t = 2 To r
+                If s < e Then ret(s, s + 1) = 1
+                s += 1
+            Next
+            s += 1
+        Next
+    End Sub
 #End Region
 
 #Region "Bi Or Ai"

@@ -253,8 +253,8 @@ Module Module_Math_CopyCode
         j = 0
         For i = 0 To k13
             kk = i + 1
-            If RowNumber(j) > kk Then
-                a(i, 0) = -1
+            If j > k12 OrElse RowNumber(j) > kk Then
+                a(i, 0) = -1 : a(i, 1) = -2 ' a row with no entries; back substitution runs over none
             Else
                 temp_j = j
                 Do While RowNumber(j) = kk
@@ -315,6 +315,21 @@ Module Module_Math_CopyCode
                             If ColNumber(j) - 1 = i Then
                                 ret = data(j)
                                 If ret = 0 Then Exit For
+                                ' Columns of the pivot row that row kk lacks are added to it as zeros; row kk is first moved to the end.
+                                For Index_j = 0 To k13
+                                    If m(Index_j) <> 0 AndAlso Array.IndexOf(ColNumber, Index_j + 1, a(kk, 0), a(kk, 1) - a(kk, 0) + 1) < 0 Then
+                                        If a(kk, 1) < data.Length - 1 Then
+                                            temp_j = data.Length
+                                            ReDim Preserve data(temp_j + a(kk, 1) - a(kk, 0)), ColNumber(temp_j + a(kk, 1) - a(kk, 0))
+                                            Array.Copy(data, a(kk, 0), data, temp_j, a(kk, 1) - a(kk, 0) + 1)
+                                            Array.Copy(ColNumber, a(kk, 0), ColNumber, temp_j, a(kk, 1) - a(kk, 0) + 1)
+                                            a(kk, 1) += temp_j - a(kk, 0) : a(kk, 0) = temp_j
+                                        End If
+                                        a(kk, 1) += 1
+                                        ReDim Preserve data(a(kk, 1)), ColNumber(a(kk, 1))
+                                        ColNumber(a(kk, 1)) = Index_j + 1
+                                    End If
+                                Next
                                 For Index_j = a(kk, 0) To a(kk, 1)
                                     data(Index_j) /= ret
                                     data(Index_j) -= m(ColNumber(Index_j) - 1)
@@ -357,7 +372,7 @@ Module Module_Math_CopyCode
     End Function
 
     Function Math_Matrix_Sparse_Rank(ByVal data() As Double, ByVal ColNumber() As Integer, ByVal RowNumber() As Integer, ByVal erro_ As Double, ByRef x As Double) As Boolean
-        Dim k_max, m_max, m, i, ii, iii As Integer
+        Dim k_max, m_max, m, i, ii, iii, r As Integer
         Dim a(,) As Integer
         Dim max As Double
         m_max = 0
@@ -393,10 +408,11 @@ Module Module_Math_CopyCode
                 a(i, 1) = m - 1
             End If
         Next
-
-        For i = 0 To m_max
+        ' Column i is eliminated with a pivot taken from rows r..m_max, and a column without one keeps row r for the next.
+        r = 0
+        For i = 0 To k_max
             max = 0
-            For ii = i To k_max
+            For ii = r To m_max
                 If a(ii, 0) <> -1 Then
                     For iii = a(ii, 0) To a(ii, 1)
                         If ColNumber(iii) = i + 1 Then
@@ -411,15 +427,15 @@ Module Module_Math_CopyCode
                 End If
             Next
             If max > 0 Then
-                If m > i Then
-                    iii = a(i, 0)
-                    a(i, 0) = a(m, 0)
+                If m > r Then
+                    iii = a(r, 0)
+                    a(r, 0) = a(m, 0)
                     a(m, 0) = iii
-                    iii = a(i, 1)
-                    a(i, 1) = a(m, 1)
+                    iii = a(r, 1)
+                    a(r, 1) = a(m, 1)
                     a(m, 1) = iii
                 End If
-                For ii = a(i, 0) To a(i, 1)
+                For ii = a(r, 0) To a(r, 1)
                     If ColNumber(ii) = i + 1 Then
                         max = data(ii)
                         Exit For
@@ -428,11 +444,11 @@ Module Module_Math_CopyCode
                 For m = 0 To k_max
                     b(m) = 0
                 Next
-                For m = a(i, 0) To a(i, 1)
+                For m = a(r, 0) To a(r, 1)
                     data(m) /= max
                     b(ColNumber(m) - 1) = data(m)
                 Next
-                m = i
+                m = r
                 Do While m < m_max
                     m += 1
                     If a(m, 0) <> -1 Then
@@ -440,6 +456,21 @@ Module Module_Math_CopyCode
                             If ColNumber(ii) - 1 = i Then
                                 max = data(ii)
                                 If max = 0 Then Exit For
+                                ' Columns of the pivot row that row m lacks are added to it as zeros; row m is first moved to the end.
+                                For iii = 0 To k_max
+                                    If b(iii) <> 0 AndAlso Array.IndexOf(ColNumber, iii + 1, a(m, 0), a(m, 1) - a(m, 0) + 1) < 0 Then
+                                        If a(m, 1) < data.Length - 1 Then
+                                            ii = data.Length
+                                            ReDim Preserve data(ii + a(m, 1) - a(m, 0)), ColNumber(ii + a(m, 1) - a(m, 0))
+                                            Array.Copy(data, a(m, 0), data, ii, a(m, 1) - a(m, 0) + 1)
+                                            Array.Copy(ColNumber, a(m, 0), ColNumber, ii, a(m, 1) - a(m, 0) + 1)
+                                            a(m, 1) += ii - a(m, 0) : a(m, 0) = ii
+                                        End If
+                                        a(m, 1) += 1
+                                        ReDim Preserve data(a(m, 1)), ColNumber(a(m, 1))
+                                        ColNumber(a(m, 1)) = iii + 1
+                                    End If
+                                Next
                                 For iii = a(m, 0) To a(m, 1)
                                     data(iii) /= max
                                     data(iii) -= b(ColNumber(iii) - 1)
@@ -451,6 +482,7 @@ Module Module_Math_CopyCode
                         Continue Do
                     End If
                 Loop
+                r += 1
             Else
                 Continue For
             End If
@@ -1043,6 +1075,7 @@ Module Module_Math_CopyCode
         Dim i, j, ii, jj As Integer
         Dim temp_re As Double
         Dim x_re(,) As Double = CType(x.Clone(), Double(,))
+        x = CType(x.Clone(), Double(,)) ' sorted below; the caller's array stays as given
         For j = 0 To n
             For i = 0 To m
                 jj = i
@@ -1105,7 +1138,7 @@ Module Module_Math_CopyCode
             num = PolyArea_(x(0), y(0), x(i - 1), y(i - 1), x(i), y(i))
             ret += num
         Next
-        Return ret
+        Return Math.Abs(ret)
     End Function
 
     Function PolyCentroid(ByVal x() As Double, ByVal y() As Double) As Double(,)
@@ -1114,7 +1147,7 @@ Module Module_Math_CopyCode
         Dim i As Integer
         For i = 2 To x.Length - 1
             num = PolyArea_(x(0), y(0), x(i - 1), y(i - 1), x(i), y(i))
-            If num > 0 Then
+            If Math.Abs(num) > 0 Then
                 ans(0, 0) = (ret * ans(0, 0) + num * (x(0) + x(i) + x(i - 1)) / 3) / (ret + num)
                 ans(1, 0) = (ret * ans(1, 0) + num * (y(0) + y(i) + y(i - 1)) / 3) / (ret + num)
                 ret += num
@@ -1123,8 +1156,10 @@ Module Module_Math_CopyCode
         Return ans
     End Function
 
+    ''' <summary>The triangle's area, negative when it turns clockwise, so that a fan of them adds up a concave polygon.</summary>
     Private Function PolyArea_(ByVal x1 As Double, ByVal y1 As Double, ByVal x2 As Double,
                               ByVal y2 As Double, ByVal x3 As Double, ByVal y3 As Double) As Double
+        Dim s As Integer = Math.Sign((x2 - x1) * (y3 - y1) - (x3 - x1) * (y2 - y1))
         Dim a As Double = (x1 - x2) ^ 2 + (y1 - y2) ^ 2
         a = Math.Sqrt(a)
         Dim b As Double = (x1 - x3) ^ 2 + (y1 - y3) ^ 2
@@ -1134,7 +1169,7 @@ Module Module_Math_CopyCode
         x1 = (a + b + c) / 2
         x2 = x1 * (x1 - a) * (x1 - b) * (x1 - c)
         x2 = Math.Sqrt(x2)
-        Return x2
+        Return s * x2
     End Function
 
     Function TriangleInertiaMoment(ByVal x() As Double, ByVal y() As Double, ByVal Direx() As Double, ByVal Direy() As Double) As Double()
@@ -1151,12 +1186,17 @@ Module Module_Math_CopyCode
         y_(1) = y(1)
         y_(2) = y(2)
         Dim j As Integer = 2
+        ' Each fan triangle counts with the sign of its turn against the polygon's, as in PolyArea.
+        Dim s As Double = 0, t As Double
+        For j = 2 To i - 1 : s += PolyArea_(x(0), y(0), x(j - 1), y(j - 1), x(j), y(j)) : Next
+        j = 2
         Do While j < i
             ret_ = TriangleInertiaMoment_(x_, y_, Direx, Direy)
             If ret_ IsNot Nothing Then
-                ret(0) += ret_(0)
-                ret(1) += ret_(1)
-                ret(2) += ret_(2)
+                t = If(s * PolyArea_(x_(0), y_(0), x_(1), y_(1), x_(2), y_(2)) < 0, -1, 1)
+                ret(0) += t * ret_(0)
+                ret(1) += t * ret_(1)
+                ret(2) += t * ret_(2)
             End If
             x_(1) = x_(2)
             y_(1) = y_(2)
