@@ -41,6 +41,13 @@ Public Class SweepSymbolicTests
         Near(f, "gaussche(x^2,0,1,200)", 1 / 3, 0.0001)
         Near(f, "gaussher(g1)", Math.Sqrt(Math.PI))
         Near(f, "intxy(x+y,0,2,0,x,20)", 4)
+        ' x limits in y: the order of integration turns, and x and y trade places in f.
+        Near(f, "intxy(x,0,y,0,1)", 1 / 6)
+        ' Other variable names, also when the second one is x.
+        Near(f, "intxy(s*t*t,0,1,0,2,10,s,t)", 4 / 3)
+        Near(f, "intxy(s*x*x,0,1,0,2,10,s,x)", 4 / 3)
+        Near(f, "intxyz(s*x*x*y*y*y,0,1,0,2,0,1,10,s,x,y)", 1 / 3)
+        Near(f, "intxyz(x*y*y*z*z*z,0,1,0,2,0,3,10,x,z,y)", 18)
         Near(f, "dichotomy(h,x,0,2,0.000001)", Math.Sqrt(2), 0.00001)
         Near(f, "orddiff2(y,0,1,1)", Math.E)
         ' -u''+p*u'+q*u=f: -u''+u'=0, u(0)=0, u(1)=1 gives (e^x-1)/(e-1).

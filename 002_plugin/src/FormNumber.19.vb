@@ -242,6 +242,8 @@ Partial Public Class FormNumber
             End If
             str = Numstr1
         End If
+        ' An odd integer exponent of a negative base gives a negative result.
+        If flag Then str = "-" & str
 
         Return str
     End Function
@@ -274,6 +276,8 @@ Partial Public Class FormNumber
         End Try
 
         f = BigNumberPow2(f, n2, n1)
+        ' The zero-base message is shown as it is, and the variable is left unchanged.
+        If f = "0的次方数必须为正数" Then GoTo L0
         If f <> "" Then
             Index = SymIndex(name_)
             SymsMath(1, Index) = f
@@ -451,10 +455,12 @@ ErrorDo:
         If x = y Or x = z Or y = z Then Return ""
 
         ' The generated code only knows the names x, y and z. When another argument is literally
-        ' named x, the two limit pairs trade places, with x used as a temporary. Otherwise the
-        ' name is rewritten to x in f.
+        ' named x, the two limit pairs trade places, with x used as a temporary, and the first name
+        ' takes that argument's place, to be rewritten below. Otherwise the name is rewritten to x
+        ' in f.
         If x <> "x" Then
             If y = "x" Then
+                y = x
                 x = x0
                 x0 = y0
                 y0 = x
@@ -462,6 +468,7 @@ ErrorDo:
                 x1 = y1
                 y1 = x
             ElseIf z = "x" Then
+                z = x
                 x = x0
                 x0 = z0
                 z0 = x
@@ -474,6 +481,7 @@ ErrorDo:
         End If
         If y <> "y" Then
             If z = "y" Then
+                z = y
                 y = y0
                 y0 = z0
                 z0 = y
@@ -602,6 +610,8 @@ ErrorDo:
 
         If x <> "x" Then
             If y = "x" Then
+                ' The limit pairs trade places, and the first name becomes the one renamed to y.
+                y = x
                 x = x0
                 x0 = y0
                 y0 = x
@@ -610,19 +620,23 @@ ErrorDo:
                 y1 = x
             Else
                 ' The inner y limits may depend on the outer variable, so its name is rewritten to
-                ' x there.
+                ' x there and in f.
                 y0 = RegReplace(y0, "\b" & x & "\b", "x")
                 y1 = RegReplace(y1, "\b" & x & "\b", "x")
+                f = RegReplace(f, "\b" & x & "\b", "x")
             End If
         End If
         If y <> "y" Then
             x0 = RegReplace(x0, "\b" & y & "\b", "y")
             x1 = RegReplace(x1, "\b" & y & "\b", "y")
+            f = RegReplace(f, "\b" & y & "\b", "y")
         End If
-        x = x0 & x1
+        x = x0 & "," & x1
         ' The outer loop evaluates x0 and x1 once, so they cannot depend on y. When they mention
-        ' y, the limit pairs trade places and y is renamed to x in the former x limits.
+        ' y, the limit pairs trade places, y is renamed to x in the former x limits, and x and y
+        ' trade names in f.
         If x <> RegReplace(x, "\by\b", "") Then
+            f = Regex.Replace(f, "\b[xy]\b", Function(m) If(m.Value = "x", "y", "x"))
             x = x0
             x0 = y0
             y0 = RegReplace(x, "\by\b", "x")
