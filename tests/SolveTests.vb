@@ -34,6 +34,17 @@ Public Class SolveTests
         Dim f = NewCalculator("a=[1 0;0 2;3 2]", "b=[4;12;18]", "z=[3 5]", "c=[-1;-1;-1]")
         Dim out = Run(f, "r=linprog(a,b,z,c)")
         Assert.Contains("x1=2" & vbLf & "x2=6" & vbLf & "max=36", out.Replace(vbCr, ""))
+        ' Sign entries not above 0 leave x1 free (-3<=x1<=5): its negative part keeps its cost.
+        f = NewCalculator("a=[1;1]", "b=[5;-3]", "z=[1]", "c=[-1;1]", "s=[-1]")
+        out = Run(f, "r=linprog(a,b,z,c,1,s)").Replace(vbCr, "")
+        Assert.Contains("x1∈R", out)
+        Assert.Contains("x1=5" & vbLf & "max=5", out)
+        Assert.Contains("x1=-3" & vbLf & "min=-3", Run(f, "r=linprog(a,b,z,c,0,s)").Replace(vbCr, ""))
+        ' No x1>=0 has x1<=-1.
+        f = NewCalculator("a=[1]", "b=[-1]", "z=[1]", "c=[-1]")
+        out = Run(f, "r=linprog(a,b,z,c)")
+        Assert.Contains("求解失败", out)
+        Assert.DoesNotContain("max=", out)
     End Sub
 
     <Fact>
@@ -78,6 +89,9 @@ Public Class SolveTests
         ' fit2's normal equations are built on [a,b]: the least-squares cubic of e^x on [-1,1].
         Run(f, "g=""exp(x)""")
         Assert.Matches("""0\.17\d*\*x\^3\+0\.53\d*\*x\^2\+0\.99\d*\*x\+0\.99\d*""", Run(f, "fit2(g,-1,1,3)"))
+        ' On [0,1] the least-squares line of x^2 is x-1/6.
+        Run(f, "g=""x^2""")
+        Assert.Matches("""(1|0\.9{6,}\d*)\*x-0\.16666\d*""", Run(f, "fit2(g,0,1,1)"))
     End Sub
 
     <Fact>

@@ -19,6 +19,12 @@ Public Class CalculatorStartTests
         Dim out = Run(f, "b=a*2+1")
         Assert.StartsWith("b =", out)
         Assert.Contains("9.00000000000000", out)
+        ' Fourteen columns end each row with a line continuation before its closing brace.
+        Run(f, "w=[1 2 3 4 5 6 7 8 9 10 11 12 13 14]")
+        Assert.Contains("29.0000000000000", Run(f, "y=w*2+1"))
+        ' Integer division between matrices, element by element.
+        Run(f, "d=[7 9;5 8]")
+        Assert.Matches("7\.0+\s+4\.0+\s+1\.0+\s+2\.0+ \]", Run(f, "q=d\a"))
     End Sub
 End Class
 

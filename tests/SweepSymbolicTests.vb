@@ -42,6 +42,7 @@ Public Class SweepSymbolicTests
         Near(f, "gaussher(g1)", Math.Sqrt(Math.PI))
         Near(f, "intxy(x+y,0,2,0,x,20)", 4)
         Near(f, "dichotomy(h,x,0,2,0.000001)", Math.Sqrt(2), 0.00001)
+        Near(f, "searchx(h,x,0.5,2,0.0001)", Math.Sqrt(2), 0.0001) ' a start with a decimal point
         Near(f, "orddiff2(y,0,1,1)", Math.E)
         ' -u''+p*u'+q*u=f: -u''+u'=0, u(0)=0, u(1)=1 gives (e^x-1)/(e-1).
         Near(f, "2orddiff(0,1,0,0,1,0,1,v)", (Math.Exp(0.5) - 1) / (Math.E - 1))

@@ -274,7 +274,9 @@ Partial Public Class FormNumber
                 Next
                 r &= "}" & vbCrLf
             Loop
-            ' Drops the trailing comma left before each closing brace in the array literals.
+            ' Drops the trailing comma left before each closing brace in the array literals, also
+            ' where a line continuation follows it.
+            r = r.Replace(", _" & vbCrLf & "}", "}")
             r = r.Replace(",}", "}")
             r &= "Dim i_ As Integer" & vbCrLf & "Dim j_ As Integer" & vbCrLf
 
@@ -286,6 +288,7 @@ Partial Public Class FormNumber
             code = code.Replace("-", "|-|")
             code = code.Replace("*", "|*|")
             code = code.Replace("/", "|/|")
+            code = code.Replace("\", "|\|")
             code = code.Replace("^", "|^|")
 
             code = code.Replace("(", "(|")

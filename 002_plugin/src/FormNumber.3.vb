@@ -195,6 +195,7 @@ Partial Public Class FormNumber
                 For K = 0 To J - 1
                     Cons(K, N) = -Cons(K, I)
                 Next
+                ret(N) = -Zvec(I)
                 N += 1
             End If
         Next
@@ -216,7 +217,10 @@ Partial Public Class FormNumber
         End If
         '开始求解
         Dim Rets(0) As Double
-        Math_Matrix_LinerarProgramming(Cons, J, Bvec, ret, Rets)
+        If Not Math_Matrix_LinerarProgramming(Cons, J, Bvec, ret, Rets) Then
+            RichTextBox_math1.Text += vbCrLf & "求解失败"
+            Exit Sub
+        End If
         '合并拆分的未知数
         N = XSign.Length
         J = 0
@@ -270,9 +274,7 @@ Partial Public Class FormNumber
         Str = Str.Replace("+-", "-") & "-------------------------" & vbCrLf
         For I = 0 To N
             Str += "x" & (I + 1).ToString
-            If XSign(I) < 0 Then
-                Str += "≤0"
-            ElseIf XSign(I) > 0 Then
+            If XSign(I) > 0 Then
                 Str += "≥0"
             Else
                 Str += "∈R"
@@ -658,6 +660,8 @@ Partial Public Class FormNumber
         End If
         If x1_h = "" Then
             x1_h = "(" & x1_end & "-" & x1_0 & ")/100"
+        End If
+        If x2_h = "" Then
             x2_h = "(" & x2_end & "-" & x2_0 & ")/100"
         End If
         '表达式1如果是名称则取之

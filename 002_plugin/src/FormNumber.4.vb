@@ -50,7 +50,7 @@ Partial Public Class FormNumber
         fun += "Dim min_ As Double=" & f & vbCrLf
         fun += "Dim minx_ As Double=" & x & vbCrLf
         fun += "Dim temp_ As Double" & vbCrLf
-        fun += x & "=" & starts & "2.34278912" + vbCrLf
+        fun += x & "=" & starts & "+2.34278912" + vbCrLf
         fun += "temp_=" & f & vbCrLf
         fun += "if temp_=min_" + vbCrLf
         fun += "if temp_=0 then" + vbCrLf
