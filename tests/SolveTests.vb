@@ -70,6 +70,8 @@ Public Class SolveTests
         Dim f = NewCalculator("x=[1;2;3;4]", "y=[2;4;6;8.5]", "xi=[1 2 3]", "yi=[1 4 9]", "sx=[0;1;2;3;4]", "sy=[0;1;8;27;64]")
         Assert.Matches("""2\.15\*x-0\.250*\d?""", Run(f, "f=polyfit(x,y,1)"))
         Assert.Contains("+2.15*x""", Run(f, "l=linefit(x,y)"))
+        Run(f, "y2=[2;4;6;8]")
+        Assert.Contains("""2*x""", Run(f, "f=polyfit(x,y2,1)")) ' a zero constant leaves the text ending in x^1
         Assert.Contains("6.25000000000000", Run(f, "z=interpl(xi,yi,2.5)"))
         ' A cubic is reproduced by the clamped spline given its end slopes 0 and 48.
         Assert.Contains("15.6250000000000", Run(f, "s=spline(sx,sy,0,48,2.5)"))

@@ -37,8 +37,10 @@ Public Class SweepSymbolicTests
         Assert.Matches("1\.0+\s+3\.0+ \]", Run(f, "int(a)"))
         Near(f, "int(x^2,0,1)", 1 / 3)
         Near(f, "int(exp(x),-inf,1)", Math.E) ' Gauss-Laguerre after x -> 1-x
+        Near(f, "int(exp(x),1,-inf)", -Math.E)
         Near(f, "gaussleg(x^2,0,1)", 1 / 3) ' nodes on [-1,1], sums scaled by (b-a)/2
         Near(f, "gaussche(x^2,0,1,200)", 1 / 3, 0.0001)
+        Near(f, "gaussche(x^2+1,0,1,200)", 4 / 3, 0.0001) ' the weight factor multiplies the whole sum
         Near(f, "gaussher(g1)", Math.Sqrt(Math.PI))
         Near(f, "intxy(x+y,0,2,0,x,20)", 4)
         Near(f, "dichotomy(h,x,0,2,0.000001)", Math.Sqrt(2), 0.00001)

@@ -110,7 +110,7 @@ Partial Public Class FormNumber
     Private Function Hadamard(ByVal n As Integer, ByRef k(,) As Double) As Integer
         Dim n1 As Integer
         ' Accepted orders are 1, powers of two, and 12 or 20 times a power of two. Any other n
-        ' returns 0 and leaves k untouched.
+        ' returns 0 and leaves k untouched. n must be at least 1, which the console checks first.
         If n Mod 12 = 0 Then
             n1 = n \ 12
             ' The jump lands inside the loop, so the quotient n1 = n \ 12 is then checked for

@@ -101,8 +101,8 @@ Partial Public Class FormNumber
         End If
     End Sub
     ''' <summary>
-    ''' Gauss-Chebyshev rule with n nodes on [a,b]. n is the last argument as text; a value below 1
-    ''' is raised to 1 for the loop count.
+    ''' Gauss-Chebyshev rule with n nodes on [a,b]. n is the last argument as text, rounded to a whole
+    ''' number; a value below 1 is raised to 1.
     ''' </summary>
     Private Sub GaussChebyshev(ByVal f As String, ByVal x As String, ByVal a As String, ByVal b As String, ByVal n1 As String, ByVal name_ As String)
         Dim sc1 As String
@@ -136,7 +136,7 @@ Partial Public Class FormNumber
         sc1 += vbCrLf & "End If"
         ' The weight is pi/n, and half of it is kept in temp_ so the nodes are
         ' cos((2i+1)*pi/(2n)). For example, n=2 gives cos(pi/4) and cos(3pi/4).
-        sc1 += vbCrLf & "A_=pi/" & n1
+        sc1 += vbCrLf & "A_=pi/" & n
         sc1 += vbCrLf & "temp_=A_/2"
         ' The loop runs 0 To n-1, so from here n1 holds the last index rather than the count.
         n -= 1
@@ -145,8 +145,8 @@ Partial Public Class FormNumber
         ' The substitution maps x in [-1,1] onto [a,b].
         f = RegReplace(f, "\b" & x & "\b", "((" & a & "+" & b & ")/2+" & x & "*(" & b & "-" & a & ")/2)")
         ' This is appended after the substitution so that this x stays the node variable.
-        ' sqrt(1-x^2) cancels the Chebyshev weight 1/sqrt(1-x^2).
-        f += "*sqrt(1-" & x & "*" & x & ")"
+        ' sqrt(1-x^2) cancels the Chebyshev weight 1/sqrt(1-x^2), so it multiplies the whole of f.
+        f = "(" & f & ")*sqrt(1-" & x & "*" & x & ")"
         sc1 += vbCrLf & "dim i_ as integer"
         sc1 += vbCrLf & "for i_=0 To " & n1
         sc1 += vbCrLf & x & "=cos((2*i_+1)*temp_)"
