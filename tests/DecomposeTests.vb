@@ -78,7 +78,7 @@ Public Class DecomposeTests
 
     <Fact>
     Public Sub EigenvaluesAndVectors()
-        Dim f = NewCalculator("a=[4 1 2;1 5 3;2 3 6]", "n=[0 1 0;0 0 1;1 0 0]", "s=[2 1;1 2]", "g=[1 2;3 4;5 6]", "p=[1 -6 11 -6]", "q=[1 0 1]")
+        Dim f = NewCalculator("a=[4 1 2;1 5 3;2 3 6]", "n=[0 1 0;0 0 1;1 0 0]", "s=[2 1;1 2]", "g=[1 2;3 4;5 6]", "p=[1 -6 11 -6]", "q=[1 0 1]", "l=[2 -6]")
         Assert.Contains("[ -0.5000000000000      0.86602540000000" & vbLf & "  -0.5000000000000      -0.8660254000000" & vbLf & "  1.00000000000000     0.00000000000000 ]", R(f, "eig(n)"))
         Assert.Contains("[ -0.5000000000000      0.86600000000000", R(f, "eig(n,400,3)"))
         Assert.Equal("ans =" & vbLf & "[ 2.19439720000000" & vbLf & "  3.38677020000000" & vbLf & "  9.41883270000000 ]", R(f, "eigs(a)"))
@@ -90,6 +90,7 @@ Public Class DecomposeTests
         Assert.Contains("其误差为:", out)
         Assert.Contains("[ 0.70710678118700", out)
         Assert.Contains("x(1)=3" & vbLf & "x(2)=2" & vbLf & "x(3)=1", R(f, "polyeig(p)"))
+        Assert.EndsWith(vbLf & "x(1)=3", R(f, "polyeig(l)"))
         Assert.Contains("(x^2+0*x+1)", R(f, "polyroots(q)"))
         Assert.Equal("目前此函数只支持求方阵的特征值。", R(f, "eig(g)"))
         Assert.Equal("此函数只支持求对称矩阵的特征值。", R(f, "eigs(n)"))

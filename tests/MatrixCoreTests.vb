@@ -11,6 +11,8 @@ Public Class MatrixCoreTests
         Assert.Contains("5.00000000000000     6.00000000000000", Run(f, "add(a,2)"))
         Assert.Contains("-4.0000000000000      -4.0000000000000", Run(f, "sub(a,b)"))
         Assert.Contains("2.00000000000000     3.00000000000000", Run(f, "sub(a,1)"))
+        Assert.Equal("维数不一致", Run(f, "sub(a,c)"))
+        Assert.Equal("维数不一致", Run(f, "sub(c,a)"))
         Assert.Contains("43.0000000000000     50.0000000000000", Run(f, "mul(a,b)"))
         Assert.Contains("19.0000000000000     26.0000000000000     33.0000000000000", Run(f, "mul(a,c)"))
         Assert.Contains("0.42857142857142     0.50000000000000", Run(f, "div(a,b)"))

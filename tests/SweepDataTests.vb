@@ -81,6 +81,8 @@ Public Class SweepDataTests
         Dim f = NewCalculator()
         Assert.Contains("[ 1.00000000000000     1.50000000000000     2.00000000000000     2.50000000000000     3.00000000000000 ]", Run(f, "r=1:0.5:3"))
         Assert.Contains("[ 5.00000000000000     4.00000000000000     3.00000000000000", Run(f, "r=5:1"))
+        ' The end is not passed when the span is no whole number of steps.
+        Assert.EndsWith("[ 1.00000000000000     3.00000000000000 ]", Run(f, "r=1:2:4"))
         Run(f, "a=[1 2 3;4 5 6]")
         Assert.Contains("[ 1.00000000000000     2.00000000000000     3.00000000000000", Run(f, "b=a"))
         Assert.Contains("[ 1.00000000000000     4.00000000000000" & vbCrLf & "  2.00000000000000", Run(f, "c=a'"))

@@ -84,7 +84,7 @@ Public Class SweepMatrixTests
                   {"sin(pi)", "0"}, {"cos(0)", "1"}, {"tan(a)", "1.5574 -2.185;-0.1425 1.1578"}, {"asin(w)", "0.5236 1.5708"},
                   {"acos(0.5)", "1.0472"}, {"atan(1)", "0.7854"}, {"sinh(1)", "1.1752"}, {"cosh(1)", "1.5431"}, {"tanh(1)", "0.7616"},
                   {"round(h)", "-2 0;2 -4"}, {"floor(h)", "-2 0;2 -4"}, {"ceiling(h)", "-1 1;3 -3"}, {"truncate(h)", "-1 0;2 -3"},
-                  {"sign(h)", "-1 1;1 -1"}, {"pow(a,2)", "7 10;15 22"}})
+                  {"sign(h)", "-1 1;1 -1"}, {"pow(a,2)", "7 10;15 22"}, {"pow(a,1)", "1 2;3 4"}})
         ' Functions inside expressions compile at run time; every operand name must still be found.
         Check(f, {{"k=sqrt(a)*2", "2 2.8284;3.4641 4"}, {"k=asin(w)+acos(w)", "1.5708 1.5708"},
                   {"k=round(h)+floor(h)-sign(h)", "-3 -1;3 -7"}})

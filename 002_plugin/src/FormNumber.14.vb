@@ -386,13 +386,12 @@ Partial Public Class FormNumber
         Return m
     End Function
     ''' <summary>
-    ''' Both operands must split evenly into m rows; the result's column count comes from sub2.
+    ''' Both operands must have m rows and the same element count, so the same size.
     ''' </summary>
     Private Function SubMatrix(ByVal sub1(,) As Double, ByVal sub2(,) As Double, ByRef ret(,) As Double, ByVal m As Short) As Boolean
         Dim i As Short, j As Short, n As Short = sub1.Length / m
         If m * n <> sub1.Length Then Return False
-        n = sub2.Length / m
-        If m * n <> sub2.Length Then Return False
+        If sub2.GetLength(0) <> m Or sub2.Length <> sub1.Length Then Return False
         m -= 1 : n -= 1
         ReDim ret(m, n)
         For i = 0 To m
@@ -531,25 +530,24 @@ Partial Public Class FormNumber
         For i = 0 To m1
             For j = 0 To n1
                 str = K1(i, j).ToString
-                ' ToString switches to E notation for very large or very small values; then only
-                ' the mantissa is rounded, and the power of ten is multiplied back in.
+                ' ToString switches to E notation for very large or very small values; then the
+                ' value itself is rounded, as rounding only the mantissa would not round it.
                 k = InStrRev(str, "E")
                 If k = 0 Then
                     ret(i, j) = CLng(str)
                 Else
-                    ret(i, j) = CLng(Mid(str, 1, k - 1))
-                    str = Mid(str, k + 1, str.Length - k)
-                    ret(i, j) *= 10 ^ CInt(str)
+                    ret(i, j) = Math.Round(K1(i, j))
                 End If
             Next j
         Next i
     End Sub
     ''' <summary>
     ''' Requires a square k1 and n of at least 1. ret is set to m×m zeros before the recursion fills
-    ''' it.
+    ''' it; for n = 1 it is a copy of k1.
     ''' </summary>
     Private Function Pow1(ByVal k1(,) As Double, ByVal m As Integer, ByVal n As Integer, ByRef ret(,) As Double) As Boolean
         If n < 1 Or m * m <> k1.Length Then Return False
+        If n = 1 Then ret = k1.Clone : Return True
         m -= 1 : ReDim ret(m, m)
         Pow1_Call(k1, n, m, ret)
         Return True
@@ -648,10 +646,9 @@ Partial Public Class FormNumber
                     t += K(i, j) ^ number
                 Next j
             Next i
-            ' NaN, such as a negative element raised to a fractional power, is recognised only
-            ' through the text ToString gives it under the current culture. An infinite sum still
-            ' reports success.
-            If t.ToString = "非数字" Then IsScu = False : Return t
+            ' NaN, such as a negative element raised to a fractional power, reports failure. An
+            ' infinite sum still reports success.
+            If Double.IsNaN(t) Then IsScu = False : Return t
             IsScu = True
         Catch Ex As Exception
             IsScu = False

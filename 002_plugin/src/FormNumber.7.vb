@@ -572,7 +572,8 @@ Partial Public Class FormNumber
             RichTextBox_math1.Text &= vbCrLf & "多项式系数个数必须大于1才有意义"
             Exit Sub
         ElseIf p.Length = 2 Then
-            r(0, 0) = -p(0, 1) / p(0, 0)
+            ' The output loop negates each root, so the root -p1/p0 is stored as p1/p0.
+            r(0, 0) = p(0, 1) / p(0, 0)
         Else
             m = p.Length             '一维数组长度
             ' The loop stops before index 0, so every coefficient is divided by the same unchanged

@@ -513,10 +513,11 @@ Partial Public Class FormNumber
                     RichTextBox_math1.Text += (vbCrLf + "数据有误" + vbCrLf) : RichTextBox_math1.SelectionStart = RichTextBox_math1.TextLength : Exit Sub
                 End If
 
-                ' The element count is (end-start)/step rounded by CInt. Example: "1:5" gives 5
-                ' elements, and "0:0.25:1" gives 0, 0.25, 0.5, 0.75, 1. A zero step makes CInt
-                ' throw, and the catch reports it.
-                Dim temp As Integer = CInt((daoshuu(2) - daoshuu(0)) / daoshuu(1))
+                ' The last index is (end-start)/step rounded down, with a small allowance for
+                ' rounding error, so no element passes the end. Example: "1:5" gives 5 elements,
+                ' "0:0.25:1" gives 0, 0.25, 0.5, 0.75, 1, and "1:2:4" gives 1, 3. A zero step makes
+                ' CInt throw, and the catch reports it.
+                Dim temp As Integer = CInt(Int((daoshuu(2) - daoshuu(0)) / daoshuu(1) + 0.0000000001))
                 Dim aa(0, temp) As Double
                 For i = 0 To temp
                     aa(0, i) = daoshuu(0) + (i * daoshuu(1))
