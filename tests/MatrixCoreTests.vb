@@ -43,6 +43,10 @@ Public Class MatrixCoreTests
         Assert.Contains("[ 21.0000000000000 ]", Run(f, "cond(a)"))
         Assert.Contains("[ 14.93303437365", Run(f, "cond2(a)"))
         Assert.Contains("[ 12.30224550406", Run(f, "cond2(c)"))
+        ' The n-norm sums absolute values: |1|+|2|+|3|+|4| and (1+8+27+64)^(1/3).
+        Run(f, "n=[-1 2;-3 4]")
+        Assert.Contains("[ 10.0000000000000 ]", Run(f, "norm(n,1)"))
+        Assert.Contains("[ 4.64158883361", Run(f, "norm(n,3)"))
     End Sub
 
     <Fact>

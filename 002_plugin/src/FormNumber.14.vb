@@ -656,8 +656,8 @@ Partial Public Class FormNumber
         Return t
     End Function
     ''' <summary>
-    ''' Sums each element raised to Type, with no absolute value, then takes the Type-th root. Type
-    ''' 2 on [3 4] gives 5.
+    ''' Sums each element's absolute value raised to Type, then takes the Type-th root. Type 2 on
+    ''' [3 4] gives 5, Type 1 on [3 -4] gives 7.
     ''' </summary>
     Private Function norm(ByVal arry(,) As Double, ByVal m1 As Integer, ByVal [Type] As Short) As Double
         Dim n1 As Integer = arry.Length / m1 - 1
@@ -666,7 +666,7 @@ Partial Public Class FormNumber
         Dim n As Double = 0
         For i = 0 To m1
             For j = 0 To n1
-                n += arry(i, j) ^ [Type]
+                n += Math.Abs(arry(i, j)) ^ [Type]
             Next
         Next
         Return n ^ (1 / [Type])
