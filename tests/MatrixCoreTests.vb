@@ -11,6 +11,8 @@ Public Class MatrixCoreTests
         Assert.Contains("5.00000000000000     6.00000000000000", Run(f, "add(a,2)"))
         Assert.Contains("-4.0000000000000      -4.0000000000000", Run(f, "sub(a,b)"))
         Assert.Contains("2.00000000000000     3.00000000000000", Run(f, "sub(a,1)"))
+        Assert.Equal("维数不一致", Run(f, "sub(a,c)"))
+        Assert.Equal("维数不一致", Run(f, "sub(c,a)"))
         Assert.Contains("43.0000000000000     50.0000000000000", Run(f, "mul(a,b)"))
         Assert.Contains("19.0000000000000     26.0000000000000     33.0000000000000", Run(f, "mul(a,c)"))
         Assert.Contains("0.42857142857142     0.50000000000000", Run(f, "div(a,b)"))
@@ -41,6 +43,10 @@ Public Class MatrixCoreTests
         Assert.Contains("[ 21.0000000000000 ]", Run(f, "cond(a)"))
         Assert.Contains("[ 14.93303437365", Run(f, "cond2(a)"))
         Assert.Contains("[ 12.30224550406", Run(f, "cond2(c)"))
+        ' The n-norm sums absolute values: |1|+|2|+|3|+|4| and (1+8+27+64)^(1/3).
+        Run(f, "n=[-1 2;-3 4]")
+        Assert.Contains("[ 10.0000000000000 ]", Run(f, "norm(n,1)"))
+        Assert.Contains("[ 4.64158883361", Run(f, "norm(n,3)"))
     End Sub
 
     <Fact>
