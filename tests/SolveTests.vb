@@ -51,12 +51,17 @@ Public Class SolveTests
         Dim f = NewCalculator("a=[1 0;0 2;3 2]", "b=[4;12;18]", "z=[3 5]", "c=[-1;-1;-1]")
         Dim out = Run(f, "r=linprog(a,b,z,c)")
         Assert.Contains("x1=2" & vbLf & "x2=6" & vbLf & "max=36", out.Replace(vbCr, ""))
-        ' Sign entries not above 0 leave x1 free (-3<=x1<=5): its negative part keeps its cost.
-        f = NewCalculator("a=[1;1]", "b=[5;-3]", "z=[1]", "c=[-1;1]", "s=[-1]")
+        ' Sign entry 0 leaves x1 free (-3<=x1<=5): its negative part keeps its cost.
+        f = NewCalculator("a=[1;1]", "b=[5;-3]", "z=[1]", "c=[-1;1]", "s=[0]")
         out = Run(f, "r=linprog(a,b,z,c,1,s)").Replace(vbCr, "")
         Assert.Contains("x1∈R", out)
         Assert.Contains("x1=5" & vbLf & "max=5", out)
         Assert.Contains("x1=-3" & vbLf & "min=-3", Run(f, "r=linprog(a,b,z,c,0,s)").Replace(vbCr, ""))
+        ' A negative sign entry keeps x1<=0.
+        Run(f, "s=[-1]")
+        out = Run(f, "r=linprog(a,b,z,c,1,s)").Replace(vbCr, "")
+        Assert.Contains("x1≤0", out)
+        Assert.Contains("max=0", out)
         ' No x1>=0 has x1<=-1.
         f = NewCalculator("a=[1]", "b=[-1]", "z=[1]", "c=[-1]")
         out = Run(f, "r=linprog(a,b,z,c)")

@@ -46,7 +46,7 @@ Public Class SweepMatrixTests
         Check(f, {{"hankel(v)", "1 2 3;2 3 0;3 0 0"}, {"vander(v)", "1 1 1;1 2 3;1 4 9"}, {"toeplitz(v)", "1 2 3;2 1 2;3 2 1"},
                   {"toeplitz(v,b)", "1 4;2 1;3 2"}, {"cauchy(x,y)", "-0.5 -0.3333 -0.25;-1 -0.5 -0.3333"}, {"hamilton(s)", "-1 -2;2 1"},
                   {"hurwitz(p)", "2 4 0 0;1 3 0 0;0 2 4 0;0 1 3 0;0 0 2 4"}, {"givens(3,4)", "0.6 0.8;-0.8 0.6"},
-                  {"m=meshgrid(-1:1:1)", "-1 0 1;-1 0 1;-1 0 1"}, {"peaks(0,0)", "0.981"}})
+                  {"meshgrid(1:2:4)", "1 3;1 3"}, {"m=meshgrid(-1:1:1)", "-1 0 1;-1 0 1;-1 0 1"}, {"peaks(0,0)", "0.981"}})
         Run(f, "n=m'")
         Assert.Equal("0.981", V(Run(f, "peaks(m,n)")).Split(";"c)(1).Split(" "c)(1))
     End Sub

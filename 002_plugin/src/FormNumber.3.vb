@@ -166,7 +166,7 @@ Partial Public Class FormNumber
 
         N = 0
         For I = 0 To XSign.Length - 1
-            If XSign(I) <= 0 Then
+            If XSign(I) = 0 Then
                 N += 1
             End If
         Next
@@ -191,12 +191,18 @@ Partial Public Class FormNumber
         Next
         '无符号限制的未知数拆分为两个非负未知数之差
         For I = 0 To XSign.Length - 1
-            If XSign(I) <= 0 Then
+            If XSign(I) = 0 Then
                 For K = 0 To J - 1
                     Cons(K, N) = -Cons(K, I)
                 Next
                 ret(N) = -Zvec(I)
                 N += 1
+            ElseIf XSign(I) < 0 Then
+                '不大于0的未知数取反为非负未知数
+                For K = 0 To J - 1
+                    Cons(K, I) = -Cons(K, I)
+                Next
+                ret(I) = -Zvec(I)
             End If
         Next
         '不等式约束加入松弛变量
@@ -227,9 +233,11 @@ Partial Public Class FormNumber
         ReDim Temp(N - 1, 0)
         ret(0) = 0
         For I = 0 To N - 1
-            If XSign(I) <= 0 Then
+            If XSign(I) = 0 Then
                 Rets(I) -= Rets(J + N)
                 J += 1
+            ElseIf XSign(I) < 0 Then
+                Rets(I) = -Rets(I)
             End If
             Temp(I, 0) = Rets(I)
             '计算目标值
@@ -274,7 +282,9 @@ Partial Public Class FormNumber
         Str = Str.Replace("+-", "-") & "-------------------------" & vbCrLf
         For I = 0 To N
             Str += "x" & (I + 1).ToString
-            If XSign(I) > 0 Then
+            If XSign(I) < 0 Then
+                Str += "≤0"
+            ElseIf XSign(I) > 0 Then
                 Str += "≥0"
             Else
                 Str += "∈R"

@@ -460,7 +460,8 @@ Partial Public Class FormNumber
             RichTextBox_math1.Text &= vbCrLf & "步长不能为0"
             Exit Sub
         End If
-        n = (max - min) / step_
+        ' The last index is rounded down, so no value passes max (1:2:4 gives 1, 3).
+        n = Int((max - min) / step_ + 0.0000000001)
         ReDim k(n, n)
 
         For j = 0 To n
