@@ -315,21 +315,7 @@ Module Module_Math_CopyCode
                             If ColNumber(j) - 1 = i Then
                                 ret = data(j)
                                 If ret = 0 Then Exit For
-                                ' Columns of the pivot row that row kk lacks are added to it as zeros; row kk is first moved to the end.
-                                For Index_j = 0 To k13
-                                    If m(Index_j) <> 0 AndAlso Array.IndexOf(ColNumber, Index_j + 1, a(kk, 0), a(kk, 1) - a(kk, 0) + 1) < 0 Then
-                                        If a(kk, 1) < data.Length - 1 Then
-                                            temp_j = data.Length
-                                            ReDim Preserve data(temp_j + a(kk, 1) - a(kk, 0)), ColNumber(temp_j + a(kk, 1) - a(kk, 0))
-                                            Array.Copy(data, a(kk, 0), data, temp_j, a(kk, 1) - a(kk, 0) + 1)
-                                            Array.Copy(ColNumber, a(kk, 0), ColNumber, temp_j, a(kk, 1) - a(kk, 0) + 1)
-                                            a(kk, 1) += temp_j - a(kk, 0) : a(kk, 0) = temp_j
-                                        End If
-                                        a(kk, 1) += 1
-                                        ReDim Preserve data(a(kk, 1)), ColNumber(a(kk, 1))
-                                        ColNumber(a(kk, 1)) = Index_j + 1
-                                    End If
-                                Next
+                                SparseFillIn(m, data, ColNumber, a, kk)
                                 For Index_j = a(kk, 0) To a(kk, 1)
                                     data(Index_j) /= ret
                                     data(Index_j) -= m(ColNumber(Index_j) - 1)
@@ -370,6 +356,29 @@ Module Module_Math_CopyCode
         Next
         Return True
     End Function
+
+    ''' <summary>
+    ''' Adds to row r of a sparse matrix (entries a(r,0)..a(r,1) of data and ColNumber) a zero in each
+    ''' column where pivot is nonzero and row r has no entry, so that elimination can fill it in. The
+    ''' row is first moved to the end of the arrays, where it can grow.
+    ''' </summary>
+    Private Sub SparseFillIn(ByVal pivot() As Double, ByRef data() As Double, ByRef ColNumber() As Integer, ByVal a(,) As Integer, ByVal r As Integer)
+        Dim j, t As Integer
+        For j = 0 To pivot.Length - 1
+            If pivot(j) <> 0 AndAlso Array.IndexOf(ColNumber, j + 1, a(r, 0), a(r, 1) - a(r, 0) + 1) < 0 Then
+                If a(r, 1) < data.Length - 1 Then
+                    t = data.Length
+                    ReDim Preserve data(t + a(r, 1) - a(r, 0)), ColNumber(t + a(r, 1) - a(r, 0))
+                    Array.Copy(data, a(r, 0), data, t, a(r, 1) - a(r, 0) + 1)
+                    Array.Copy(ColNumber, a(r, 0), ColNumber, t, a(r, 1) - a(r, 0) + 1)
+                    a(r, 1) += t - a(r, 0) : a(r, 0) = t
+                End If
+                a(r, 1) += 1
+                ReDim Preserve data(a(r, 1)), ColNumber(a(r, 1))
+                ColNumber(a(r, 1)) = j + 1
+            End If
+        Next
+    End Sub
 
     Function Math_Matrix_Sparse_Rank(ByVal data() As Double, ByVal ColNumber() As Integer, ByVal RowNumber() As Integer, ByVal erro_ As Double, ByRef x As Double) As Boolean
         Dim k_max, m_max, m, i, ii, iii, r As Integer
@@ -456,21 +465,7 @@ Module Module_Math_CopyCode
                             If ColNumber(ii) - 1 = i Then
                                 max = data(ii)
                                 If max = 0 Then Exit For
-                                ' Columns of the pivot row that row m lacks are added to it as zeros; row m is first moved to the end.
-                                For iii = 0 To k_max
-                                    If b(iii) <> 0 AndAlso Array.IndexOf(ColNumber, iii + 1, a(m, 0), a(m, 1) - a(m, 0) + 1) < 0 Then
-                                        If a(m, 1) < data.Length - 1 Then
-                                            ii = data.Length
-                                            ReDim Preserve data(ii + a(m, 1) - a(m, 0)), ColNumber(ii + a(m, 1) - a(m, 0))
-                                            Array.Copy(data, a(m, 0), data, ii, a(m, 1) - a(m, 0) + 1)
-                                            Array.Copy(ColNumber, a(m, 0), ColNumber, ii, a(m, 1) - a(m, 0) + 1)
-                                            a(m, 1) += ii - a(m, 0) : a(m, 0) = ii
-                                        End If
-                                        a(m, 1) += 1
-                                        ReDim Preserve data(a(m, 1)), ColNumber(a(m, 1))
-                                        ColNumber(a(m, 1)) = iii + 1
-                                    End If
-                                Next
+                                SparseFillIn(b, data, ColNumber, a, m)
                                 For iii = a(m, 0) To a(m, 1)
                                     data(iii) /= max
                                     data(iii) -= b(ColNumber(iii) - 1)
