@@ -1,9 +1,9 @@
 Module Module_File
-    Function GetFilesFromDirectory(ByVal DirectoryPath As String, ByVal Extion As String, ByRef Files() As String) As Integer
+    Function GetFilesFromDirectory(ByVal DirectoryPath As String, ByVal Extension As String, ByRef Files() As String) As Integer
         '函数：从一个目录中搜索所有特定扩展名的文件，包括子文件夹
         '输入参数：
         '  DirectoryPath:目录完整路径
-        '  Extion:待搜索文件扩展名
+        '  Extension:待搜索文件扩展名
         '输出：
         '  Files:文件数组，以绝对路径表示
         '返回值
@@ -22,11 +22,11 @@ Module Module_File
         Dim mi As Integer, mj As Integer
         Dim count As Integer = result.Length - 1
         mi = 0
-        Extion = Extion.ToLower
+        Extension = Extension.ToLower
         '-----------筛选文件开始----------
         If count = 0 Then
             '筛选数组仅有1个元素，单独处理
-            If result(0).ToLower.EndsWith(Extion) Then
+            If result(0).ToLower.EndsWith(Extension) Then
                 ReDim Files(0)
                 Files(0) = result(0)
                 Return (1)
@@ -40,7 +40,7 @@ Module Module_File
             For mi = 0 To count
                 Files(mi) = result(mi)
                 result(mi) = result(mi).ToLower
-                If Not result(mi).EndsWith(Extion) Then
+                If Not result(mi).EndsWith(Extension) Then
                     result(mi) = ""
                     Files(mi) = ""
                 End If
