@@ -25,7 +25,6 @@ Public Class Form1
             Dim temp As TreeNode
 
             i = TreeView1.Nodes.Count - 1
-            para(0) = para(0).ToLower
             ' Scans from the last node down, so with duplicate names the last one wins.
             Do While i >= 0
                 If TreeView1.Nodes(i).Text.ToLower = para(0) Then Exit Do
@@ -34,7 +33,6 @@ Public Class Form1
             If i >= 0 Then
                 temp = TreeView1.Nodes(i)
                 For pi = 1 To para.Length - 1
-                    para(pi) = para(pi).ToLower
                     i = (temp.Nodes.Count - 1)
                     Do While i >= 0
                         If para(pi) = temp.Nodes(i).Text.ToLower Then
@@ -177,21 +175,15 @@ Public Class Form1
     End Sub
 
     Private Function Blue(ByVal match As System.Text.RegularExpressions.Match) As String
-        Dim result As String
-        result = "<FONT color=" + """" + "#222299" + """" + ">" + match.Value + "</FONT>"
-        Return result
+        Return "<FONT color=" + """" + "#222299" + """" + ">" + match.Value + "</FONT>"
     End Function
 
     Private Function Green(ByVal match As System.Text.RegularExpressions.Match) As String
-        Dim result As String
-        result = "<FONT color=" + """" + "#009900" + """" + ">" + match.Value + "</FONT>"
-        Return result
+        Return "<FONT color=" + """" + "#009900" + """" + ">" + match.Value + "</FONT>"
     End Function
 
     Private Function Red(ByVal match As System.Text.RegularExpressions.Match) As String
-        Dim result As String
-        result = "<FONT color=" + """" + "#ee2200" + """" + ">" + match.Value + "</FONT>"
-        Return result
+        Return "<FONT color=" + """" + "#ee2200" + """" + ">" + match.Value + "</FONT>"
     End Function
     '针对筛选文件的部分
     Dim SearchText As String
@@ -361,8 +353,7 @@ Public Class Form1
     End Function
 
     Private Sub TextBox1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox1.KeyDown
-        ' 13 is the Enter key.
-        If e.KeyValue = 13 Then
+        If e.KeyCode = Keys.Enter Then
             TextBox1.Text = TextBox1.Text.Trim
             If TextBox1.Text <> "" Then
                 Button_下一个_Click(Nothing, Nothing)
