@@ -1,5 +1,5 @@
 ''' <summary>
-''' plot3.exe: plot3 and contour (FormNumber.12.vb Plot3) write plot3.x, plot3.y, plot3.z and
+''' plot3.exe: plot3 and contour (FormNumber.Plot3) write plot3.x, plot3.y, plot3.z and
 ''' plot3.info beside it and start it; it shows plot3 in the calculator's own DrawPlot3D and
 ''' contour as contour lines in a window of its own.
 ''' </summary>

@@ -1,4 +1,4 @@
-' Stand-in for the MATLAB host program, which is not rebuilt here. matlab(on) (FormNumber.12.vb)
+' Stand-in for the MATLAB host program, which is not rebuilt here. matlab(on) (FormNumber.MatlabONorOFF)
 ' gets it through CreateObject("Matlab.Application"): under Mono, CreateObject looks for a class
 ' with that ProgId in the assemblies beside the calling exe, where plugin.vbproj puts Matlab.dll.
 ' It computes nothing: Execute hands back the command it was given.

@@ -1,4 +1,4 @@
-' Stand-in for the script control that geoplot (FormNumber.19.vb GeometryPlot) gets through
+' Stand-in for the script control that geoplot (FormNumber.GeometryPlot) gets through
 ' CreateObject("ScriptControl"); under Mono, CreateObject finds this class by its ProgId in the
 ' assemblies beside plugin.exe. Eval computes a VBScript arithmetic expression of numbers:
 ' + - * / ^ (^ before negation, as VBScript does), brackets and the maths functions.
