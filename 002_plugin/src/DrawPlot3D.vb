@@ -38,14 +38,14 @@ Public Class DrawPlot3D
         End If
         Dim i, j As Integer
         Dim y_change As Double  '隐含两个小圆圈间一个像素点对应的像素点表示的数据
-        Dim Height, ToTalValueY As Integer
+        Dim Height, OriginX As Integer
         Dim x_change As Double
         Dim HelpX_3d As Integer
         Dim HelpY_3d As Integer
         Dim X_Int(m, n) As Integer   '这里是用于显示现实中的坐标,我们也可以添加一个矩阵来收集实际值
         Dim Y_Int(m, n) As Integer
 
-        ToTalValueY = 40
+        OriginX = 40
         Height = PictureBox1.Height - 40
         x_change = PictureBox1.Width - 100
         y_change = PictureBox1.Height - 80
@@ -59,7 +59,7 @@ Public Class DrawPlot3D
                 ' Data maps into [40, Width-60] horizontally and from Height-40 up to 40
                 ' vertically. In the 692×526 box, that is x 40..632 and y 486..40. Screen y grows
                 ' downward, hence the subtraction. Values that are all equal (y range 0) lie on the x axis.
-                X_Int(i, j) = ToTalValueY + CInt(x_change * x(i, j) / MaxX) '左上角为0,0
+                X_Int(i, j) = OriginX + CInt(x_change * x(i, j) / MaxX) '左上角为0,0
                 Y_Int(i, j) = Height - CInt(y_change * y(i, j) / If(MaxY = 0, 1, MaxY))
 
             Next

@@ -4,7 +4,6 @@ Imports System.IO
 
 Public Class FormDescription
     Private Sub LinkLabel1_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabel1.LinkClicked
-        Dim fs As String = Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles) & "\Outlook Express\msimn.exe"  '邮件目录
         Try
             Process.Start("mailto:author@mail.example") ' 打开自己得邮箱
         Catch ex As Exception

@@ -1,4 +1,3 @@
-Imports plugin.FormMain
 Public Class FormFind
     ''' <summary>
     ''' The caller sets rich and findTxe before showing the form: rich is the RichTextBox to
