@@ -26,11 +26,10 @@ Public Class Matrix
         Dim N As Integer = K1.Length \ m1
         M -= 1
         N -= 1
-        Dim L1 As Integer = N
         ReDim k(M, N)
         Dim I, J As Integer
         For I = 0 To m1 - 1
-            For J = 0 To L1
+            For J = 0 To N
                 k(I, J) = K1(I, J)
             Next
         Next
@@ -43,11 +42,10 @@ Public Class Matrix
         Dim N As Integer = k.Length \ m1
         M -= 1
         N -= 1
-        Dim L1 As Integer = N
         ReDim K1(M, N)
         Dim I, J As Integer
         For I = 0 To m1 - 1
-            For J = 0 To L1
+            For J = 0 To N
                 K1(I, J) = k(I, J)
             Next
         Next

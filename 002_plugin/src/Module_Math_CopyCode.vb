@@ -239,35 +239,35 @@ Module Module_Math_CopyCode
 
 
     Function Math_Matrix_SparseSolveGauss(ByVal data() As Double, ByVal ColNumber() As Integer, ByVal RowNumber() As Integer, ByVal B() As Double, ByRef x(,) As Double) As Boolean
-        Dim kk, k12, k13, i, j, Index_j, temp_j As Integer
+        Dim kk, last_entry, m_max, i, j, Index_j, temp_j As Integer
         Dim ret As Double
-        k13 = B.Length - 1
-        k12 = data.Length - 1
-        For i = 0 To k12 - 1
+        m_max = B.Length - 1
+        last_entry = data.Length - 1
+        For i = 0 To last_entry - 1
             If RowNumber(i) > RowNumber(i + 1) Then Return False
             If ColNumber(i) < 1 Or ColNumber(i) > B.Length Then Return False
         Next
-        If RowNumber(0) < 1 Or RowNumber(k12) > B.Length Then Return False
-        Dim a(k13, 1) As Integer
-        Dim m(k13) As Double
+        If RowNumber(0) < 1 Or RowNumber(last_entry) > B.Length Then Return False
+        Dim a(m_max, 1) As Integer
+        Dim m(m_max) As Double
         j = 0
-        For i = 0 To k13
+        For i = 0 To m_max
             kk = i + 1
-            If j > k12 OrElse RowNumber(j) > kk Then
+            If j > last_entry OrElse RowNumber(j) > kk Then
                 a(i, 0) = -1 : a(i, 1) = -2 ' a row with no entries; back substitution runs over none
             Else
                 temp_j = j
                 Do While RowNumber(j) = kk
                     j += 1
-                    If j > k12 Then Exit Do
+                    If j > last_entry Then Exit Do
                 Loop
                 a(i, 0) = temp_j
                 a(i, 1) = j - 1
             End If
         Next
-        For i = 0 To k13
+        For i = 0 To m_max
             ret = 0
-            For kk = i To k13
+            For kk = i To m_max
                 If a(kk, 0) <> -1 Then
                     For temp_j = a(kk, 0) To a(kk, 1)
                         If ColNumber(temp_j) = i + 1 Then
@@ -299,7 +299,7 @@ Module Module_Math_CopyCode
                         Exit For
                     End If
                 Next
-                For j = 0 To k13
+                For j = 0 To m_max
                     m(j) = 0
                 Next
                 For j = a(i, 0) To a(i, 1)
@@ -308,7 +308,7 @@ Module Module_Math_CopyCode
                 Next
                 B(i) /= ret
                 kk = i
-                Do While kk < k13
+                Do While kk < m_max
                     kk += 1
                     If a(kk, 0) <> -1 Then
                         For j = a(kk, 0) To a(kk, 1)
@@ -333,8 +333,8 @@ Module Module_Math_CopyCode
                 Continue For
             End If
         Next
-        ReDim x(k13, 0)
-        For i = k13 To 0 Step -1
+        ReDim x(m_max, 0)
+        For i = m_max To 0 Step -1
             ret = 0
             For j = a(i, 0) To a(i, 1)
                 kk = ColNumber(j) - 1
@@ -1172,7 +1172,6 @@ Module Module_Math_CopyCode
         Dim y_() As Double = New Double(2) {}
         Dim ret() As Double = New Double(3) {}
         Dim ret_ As Double()
-        ret_ = New Double(2) {}
         Dim i As Integer = x.Length
         x_(0) = x(0)
         x_(1) = x(1)
@@ -1227,7 +1226,7 @@ Module Module_Math_CopyCode
         If j = 3 Then j = 0
         Dim retx, rety As Double
         If Not TriangleInertiaMoment_call(x(i), y(i), x(j), y(j), x(k), y(k), retx, rety) Then Return Nothing
-        Dim ret() As Double = New Double(2) {}
+        Dim ret() As Double
         ret = TriangleInertiaMoment_call2(x(i), y(i), retx, rety, x(k), y(k), Direx(0), Direy(0), Direx(1), Direy(1))
         x_ = TriangleInertiaMoment_call2(x(j), y(j), retx, rety, x(k), y(k), Direx(0), Direy(0), Direx(1), Direy(1))
         ret(0) += x_(0)
@@ -1771,12 +1770,11 @@ A:
             End If
             j1 = j2
         Else
-            Dim ii As Integer = j1
             ReDim Preserve Data(i)
             If IsMul = True Then
-                Data(i) = PluralMul(Data(ii), Data(j2))
+                Data(i) = PluralMul(Data(j1), Data(j2))
             Else
-                Data(i) = PluralDiv(Data(ii), Data(j2))
+                Data(i) = PluralDiv(Data(j1), Data(j2))
             End If
         End If
 
@@ -1823,16 +1821,15 @@ A:
             l = CDbl(str2)
             str2 = str
         Else
-            Dim s As Integer = s2
             i += 1
             ReDim Preserve Data(i)
             Data(i) = New Plural
             If str.StartsWith("-") Then
-                Data(i).real = -Data(s).real
-                Data(i).Imag = -Data(s).Imag
+                Data(i).real = -Data(s2).real
+                Data(i).Imag = -Data(s2).Imag
             Else
-                Data(i).real = Data(s).real
-                Data(i).Imag = Data(s).Imag
+                Data(i).real = Data(s2).real
+                Data(i).Imag = Data(s2).Imag
             End If
 
             If str2.StartsWith("-") Then

@@ -350,7 +350,7 @@ Module Module_Math_Decompose
 
     '用h第col列第k行以下的元素构造豪斯霍尔德阵H=I-2vv'/(v'v), 令h=Hh(right为True时h=HhH), q非Nothing时q=qH
     Private Sub Dec_House(ByRef h(,) As Double, ByVal col As Integer, ByVal k As Integer, ByVal right As Boolean, ByVal q(,) As Double)
-        Dim m As Integer = h.GetUpperBound(0), i, j As Integer, s, b As Double, v(m) As Double
+        Dim m As Integer = h.GetUpperBound(0), i As Integer, s, b As Double, v(m) As Double
         For i = k To m : v(i) = h(i, col) : s += v(i) * v(i) : Next
         If s = 0 Then Exit Sub
         s = If(v(k) > 0, -Sqrt(s), Sqrt(s))
