@@ -89,8 +89,8 @@ Partial Public Class FormNumber
             Str1 = Mid(Str1, 1, index - 1)
             ' Uses the full Double text, while replaceE and replacePi substitute fixed 15-digit
             ' strings.
-            value = RegReplace(value, "\be\b", (2.718281828459045).ToString)
-            value = RegReplace(value, "\bpi\b", (3.141592653589793).ToString)
+            value = RegReplace(value, "\be\b", Math.E.ToString)
+            value = RegReplace(value, "\bpi\b", Math.PI.ToString)
             Str1 = Trim_(Str1)
             If Str1.EndsWith("=") Then
                 index = InStrRev(Str1, vbLf)

@@ -91,9 +91,9 @@ Partial Public Class FormNumber
         j = GetMathIndex(values)
         If j = -1 Then
             If values = "pi" Then
-                values_(0, 0) = 3.141592653589793
+                values_(0, 0) = Math.PI
             ElseIf values = "e" Then
-                values_(0, 0) = 2.718281828459045
+                values_(0, 0) = Math.E
             Else
                 Try
                     values_(0, 0) = CDbl(values)
@@ -220,23 +220,23 @@ Partial Public Class FormNumber
     Private Sub RichTextBox_math1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles RichTextBox_math1.KeyDown
         If e.KeyCode = Keys.Enter Then
             If RichTextBox_math1.Lines.Length = 0 Then Exit Sub
-            Dim cmd__, ctmep As String
+            Dim cmd__, lastLine As String
             ' Only a non-empty last line triggers a command. cmd__ then holds the whole trimmed
             ' text.
             cmd__ = RichTextBox_math1.Lines(RichTextBox_math1.Lines.Length - 1)
             If cmd__ = "" Then Exit Sub
             Dim i As Integer
             cmd__ = RichTextBox_math1.Text.Trim
-            i = InStrRev(cmd__, vbLf) : ctmep = Mid(cmd__, i + 1, cmd__.Length - i).TrimStart.ToLower
+            i = InStrRev(cmd__, vbLf) : lastLine = Mid(cmd__, i + 1, cmd__.Length - i).TrimStart.ToLower
             ' While the engine object is set, every Enter goes to MatlabRun and no local command
             ' is parsed.
             If Matlab IsNot Nothing Then
                 MatlabRun(cmd__) : Exit Sub
             End If
-            If ctmep.StartsWith("sym ") Then
+            If lastLine.StartsWith("sym ") Then
                 ' More than six characters are needed, so at least "sym a=b".
-                If ctmep.Length > 6 Then
-                    ctmep = Mid(ctmep, 5, ctmep.Length - 4) : GetSym(ctmep)
+                If lastLine.Length > 6 Then
+                    lastLine = Mid(lastLine, 5, lastLine.Length - 4) : GetSym(lastLine)
                 End If
             ElseIf cmd__.EndsWith("]") Then
                 获得矩阵(cmd__)
@@ -244,18 +244,18 @@ Partial Public Class FormNumber
                 创建符号变量(cmd__)
             ElseIf cmd__.EndsWith(")") Then
                 i = InStrRev(cmd__, vbLf)
-                If i > 0 Then ctmep = Mid(cmd__, i + 1, cmd__.Length - i) Else ctmep = cmd__
-                ctmep = ctmep.Replace(" ", "").ToLower
+                If i > 0 Then lastLine = Mid(cmd__, i + 1, cmd__.Length - i) Else lastLine = cmd__
+                lastLine = lastLine.Replace(" ", "").ToLower
 
                 Dim texpress As New System.Text.RegularExpressions.Regex("[\+\*\/\\\^]")
                 ' Operators without a comma mean an expression. A comma, or no minus at all, means
                 ' a function call. A minus alone counts as an expression only when it sits next to
                 ' a parenthesis.
-                If texpress.IsMatch(ctmep) And ctmep.IndexOf(",") = -1 Then
+                If texpress.IsMatch(lastLine) And lastLine.IndexOf(",") = -1 Then
                     执行命令3(cmd__)
-                ElseIf ctmep.IndexOf(",") <> -1 Or ctmep.IndexOf("-") = -1 Then
+                ElseIf lastLine.IndexOf(",") <> -1 Or lastLine.IndexOf("-") = -1 Then
                     执行命令2(cmd__)
-                ElseIf ctmep.IndexOf("-(") <> -1 Or ctmep.IndexOf(")-") <> -1 Then
+                ElseIf lastLine.IndexOf("-(") <> -1 Or lastLine.IndexOf(")-") <> -1 Then
                     执行命令3(cmd__)
                 Else
                     执行命令2(cmd__)
@@ -467,9 +467,9 @@ Partial Public Class FormNumber
                 Else
                     Try
                         If name = "pi" Then
-                            k2(0, 0) = 3.141592653589793
+                            k2(0, 0) = Math.PI
                         ElseIf name = "e" Then
-                            k2(0, 0) = 2.718281828459045
+                            k2(0, 0) = Math.E
                         Else
                             k2(0, 0) = CDbl(name)
                         End If
@@ -496,7 +496,7 @@ Partial Public Class FormNumber
             End If
         Else
             ' Whole-word pi and e are replaced by their values before the range parts are parsed.
-            name = RegReplace(name, "\bpi\b", 3.141592653589793.ToString) : name = RegReplace(name, "\be\b", 2.718281828459045.ToString)
+            name = RegReplace(name, "\bpi\b", Math.PI.ToString) : name = RegReplace(name, "\be\b", Math.E.ToString)
             Dim strs() As String = name.Split(":")
             Dim daoshuu(2) As Double : i = strs.Length
             Try

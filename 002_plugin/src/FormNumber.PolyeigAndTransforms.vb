@@ -237,7 +237,7 @@ Partial Public Class FormNumber
         ' final character.
         Dim i As Integer = InStrRev(code, vbLf) + 1
         code = Mid(code, i, code.Length - i)
-        i = code.IndexOf(Chr(34))
+        i = code.IndexOf(ControlChars.Quote)
         ' A line with no quote, or with the quote as its last remaining character, is ignored.
         If i <= -1 Or i >= code.Length - 1 Then Exit Sub
 
@@ -530,7 +530,6 @@ Partial Public Class FormNumber
         Dim m As Integer = GetMathIndex(f)
         Dim p(,) As Double
         ReDim p(0, 0)
-        m = GetMathIndex(f)
         If m = -1 Then
             m = GetSymIndex(f) '在符号变量中求取f
             If m = -1 Then RichTextBox_math1.Text &= vbCrLf & "无法识别的变量:" & f : Exit Sub

@@ -72,7 +72,7 @@ Partial Public Class FormNumber
                 Try
                     IsX(0) = CDbl(x_)
                 Catch ex As Exception
-                    Me.RichTextBox_math1.Text &= Chr(13) + Chr(10) & "错误的参数:" & x_
+                    Me.RichTextBox_math1.Text &= vbCrLf & "错误的参数:" & x_
                     Me.RichTextBox_math1.SelectionStart = Me.RichTextBox_math1.TextLength
                     Exit Sub
                 End Try
@@ -102,7 +102,7 @@ Partial Public Class FormNumber
                 Try
                     IsY(0) = CDbl(y_)
                 Catch ex As Exception
-                    Me.RichTextBox_math1.Text &= Chr(13) + Chr(10) & "错误的参数:" & y_
+                    Me.RichTextBox_math1.Text &= vbCrLf & "错误的参数:" & y_
                     Me.RichTextBox_math1.SelectionStart = Me.RichTextBox_math1.TextLength
                     Exit Sub
                 End Try
@@ -129,7 +129,7 @@ Partial Public Class FormNumber
                     IsY(i) = IsY(0)
                 Next
             ElseIf IsX.Length <> IsY.Length Or Mx <> My Then
-                Me.RichTextBox_math1.Text &= Chr(13) + Chr(10) & "矩阵" & x_ & "与矩阵" & y_ & "维数不一致"
+                Me.RichTextBox_math1.Text &= vbCrLf & "矩阵" & x_ & "与矩阵" & y_ & "维数不一致"
                 Me.RichTextBox_math1.SelectionStart = Me.RichTextBox_math1.TextLength
                 Exit Sub
             End If
@@ -252,58 +252,58 @@ Partial Public Class FormNumber
     End Sub
 
     Private Sub Plot3(ByVal x As String, ByVal y As String, ByVal z As String, ByVal Value_ As String, ByVal IsPlot3 As Boolean)
-        Dim Nx, Ny, i, j, i0 As Integer
+        Dim iy, iz, i, j, ix As Integer
         Dim Mx(,), My_(,), mz(,) As Double
         Dim str As String()
-        i0 = GetMathIndex(x)
-        If i0 = -1 Then
+        ix = GetMathIndex(x)
+        If ix = -1 Then
             Me.RichTextBox_math1.Text &= vbCrLf & "无法识别的矩阵变量:" & x
             Return
         End If
-        Nx = GetMathIndex(y)
-        If Nx = -1 Then
+        iy = GetMathIndex(y)
+        If iy = -1 Then
             Me.RichTextBox_math1.Text &= vbCrLf & "无法识别的矩阵变量:" & y
             Return
         End If
-        Ny = GetMathIndex(z)
-        If Ny = -1 Then
+        iz = GetMathIndex(z)
+        If iz = -1 Then
             Me.RichTextBox_math1.Text &= vbCrLf & "无法识别的矩阵变量:" & z
             Return
         End If
         ReDim Mx(0, 0), My_(0, 0), mz(0, 0)
-        Math1(i0).GetK(Mx)
-        Math1(Nx).GetK(My_)
-        Math1(Ny).GetK(mz)
+        Math1(ix).GetK(Mx)
+        Math1(iy).GetK(My_)
+        Math1(iz).GetK(mz)
         ' x must be a vector: either a single row, or a column where every row holds one element.
-        If Mx.Length > Math1(i0).m And Math1(i0).m > 1 Then
+        If Mx.Length > Math1(ix).m And Math1(ix).m > 1 Then
             Me.RichTextBox_math1.Text &= vbCrLf & "矩阵维数不对应:" & x
             Return
         End If
-        If My_.Length > Math1(Nx).m And Math1(Nx).m > 1 Then
+        If My_.Length > Math1(iy).m And Math1(iy).m > 1 Then
             Me.RichTextBox_math1.Text &= vbCrLf & "矩阵维数不对应:" & y
             Return
         End If
         ' z needs one row per element of x and len(x)*len(y) elements in all, because it is
         ' written as len(x) lines of len(y) values each.
-        If Math1(Ny).m <> Mx.Length Or mz.Length <> My_.Length * Mx.Length Then
+        If Math1(iz).m <> Mx.Length Or mz.Length <> My_.Length * Mx.Length Then
             Me.RichTextBox_math1.Text &= vbCrLf & "矩阵维数不对应:" & z
             Return
         End If
         ReDim str(2)
         Dim mmx, mmy As Integer
-        '行 = Math1(i0).m
-        mmx = Math1(i0).m - 1
+        '行 = Math1(ix).m
+        mmx = Math1(ix).m - 1
         'i*行 = Mx.Length
-        mmy = Mx.Length \ Math1(i0).m - 1
+        mmy = Mx.Length \ Math1(ix).m - 1
         For i = 0 To mmx
             For j = 0 To mmy
                 str(0) &= Mx(i, j).ToString & " "
             Next
         Next
         str(0) = Mid(str(0), 1, str(0).Length - 1)
-        '行 = Math1(Nx).m.
-        mmx = Math1(Nx).m - 1
-        mmy = My_.Length \ Math1(Nx).m - 1
+        '行 = Math1(iy).m.
+        mmx = Math1(iy).m - 1
+        mmy = My_.Length \ Math1(iy).m - 1
         For i = 0 To mmx
             For j = 0 To mmy
                 str(1) &= My_(i, j).ToString & " "
@@ -312,14 +312,14 @@ Partial Public Class FormNumber
         str(1) = Mid(str(1), 1, str(1).Length - 1)
         mmy = My_.Length - 1
         mmx = Mx.Length - 1
-        ' i0 and Nx are reused as loop counters here, because their index values are not needed
+        ' ix and iy are reused as loop counters here, because their index values are not needed
         ' after this point.
-        For i0 = 0 To mmx
-            For Nx = 0 To mmy
-                str(2) &= mz(i0, Nx).ToString
-                If Nx < mmy Then str(2) &= " "
+        For ix = 0 To mmx
+            For iy = 0 To mmy
+                str(2) &= mz(ix, iy).ToString
+                If iy < mmy Then str(2) &= " "
             Next
-            If i0 < mmx Then str(2) &= vbCrLf
+            If ix < mmx Then str(2) &= vbCrLf
         Next
         x = Application.ExecutablePath
         ' x ends in "plot3.", so the extensions x, y, z, info and exe are appended to it. Each
@@ -461,7 +461,7 @@ Partial Public Class FormNumber
             comment1 = BgRand(i)
         Else
             IsTyp -= 15
-            comment1 = Big_Sin_Cos_Tan(comment1, IsTyp).ToString
+            comment1 = Big_Sin_Cos_Tan(comment1, IsTyp)
         End If
         ' An empty result from any routine counts as failure and leaves SymsMath unchanged.
         If comment1 = "" Then
@@ -552,10 +552,8 @@ Partial Public Class FormNumber
     'Plot(x,y)画多种类型的图
     '画不同类型的图:比如直线图,散点图,三维图,概率图.
     Private Function plotNumber(ByVal fs As String, ByVal typ_ As String) As Boolean
-        Dim s As String
         Dim str As String()
-        s = fs
-        str = s.Split(CChar(","))
+        str = fs.Split(CChar(","))
         Dim i, x As Integer
         Dim p As Object
         Dim mat() As Integer
