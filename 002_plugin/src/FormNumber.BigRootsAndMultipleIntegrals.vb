@@ -317,7 +317,7 @@ L0:
             End If
         End With
 
-        Dim x00, y0 As Double, IsType_ As Integer
+        Dim x00 As Double, IsType_ As Integer
         Try
             x00 = CDbl(x0)
             IsType_ = CInt(IsType)
@@ -363,7 +363,7 @@ L0:
         Next
 
         Dim ff(1) As String, fp As New FormFPlot
-        Dim x1(1), y1(1), x2(1) As Matrix
+        Dim x1(1), x2(1) As Matrix
         x1(0) = New Matrix
         x1(0).m = 1
         x1(0).SetK(xx)

@@ -297,8 +297,7 @@ Partial Public Class FormNumber
         End If
         fun += vbCrLf & "Return f(0).ToString"
         fun += vbCrLf & "End Function"
-        fun = RunCode(fun)
-        Return fun
+        Return RunCode(fun)
     End Function
 
     Private Sub Toeplitz(ByVal x As String, ByVal y As String, ByVal name_ As String)

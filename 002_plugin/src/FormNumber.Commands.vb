@@ -1108,9 +1108,9 @@ Partial Public Class FormNumber
                     H1index = Math1(Mi).m
                     Sort(M1, H1index, isbig, T1)
                 ElseIf ansname = "sum" Then
-                    Dim BoolError As Boolean
-                    T1(0, 0) = sun(M1, Math1(Mi).m, maosp, BoolError)
-                    If BoolError = False Then
+                    Dim IsSuccess As Boolean
+                    T1(0, 0) = sun(M1, Math1(Mi).m, maosp, IsSuccess)
+                    If IsSuccess = False Then
                         RichTextBox_math1.Text &= vbNewLine & "矩阵元素有负数，不能进行开偶数次方。"
                         RichTextBox_math1.SelectionStart = RichTextBox_math1.TextLength
                         Exit Sub

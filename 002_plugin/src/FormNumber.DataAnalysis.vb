@@ -4,7 +4,7 @@ Partial Public Class FormNumber
 
     '这里是常微分方程中的二阶常微分方程组
     Private Sub OrdDifferential2(ByVal f As String, ByVal p As String, ByVal q As String, ByVal ua As String, ByVal ub As String, ByVal a As String, ByVal b As String, ByVal x0 As String, ByVal x As String, ByVal n As String, ByVal name_ As String)
-        Dim min As Double, max As Double, par As Integer, c As Double, d As Double, i As Integer, m As Integer, m1 As Double
+        Dim min As Double, max As Double, par As Integer, c As Double, d As Double, m1 As Double
         Dim k As Integer
         k = GetSymIndex(f)
         If k > -1 Then f = SymsMath(1, k)
@@ -295,7 +295,7 @@ Partial Public Class FormNumber
     '求平面图形的面积或者惯性矩  面积:1 质心:2 惯性矩:0
     Private Sub Momentofinertia(ByVal pox As String, ByVal poy As String, ByVal drx As String, ByVal dry As String, ByVal name_ As String, ByVal IsArea As Short)
         Dim m As Integer, n As Integer, i As Integer, j As Integer, k As Integer
-        Dim kk(0, 0) As Double, x As Double, y As Double, b() As Double
+        Dim kk(0, 0) As Double, b() As Double
         Dim poy_() As Double, pox_() As Double, dr1(1), dr2(1) As Double
         ReDim poy_(0), pox_(0), dr1(1), dr2(1)
         m = GetMathIndex(pox)

@@ -342,7 +342,6 @@ Partial Public Class FormNumber
         End If
         Dim temp(top) As Boolean
         Dim index, q As Integer
-        index = 1
         q = 3
         For index = 3 To top
             temp(index) = True
@@ -621,23 +620,23 @@ Partial Public Class FormNumber
         End If
         RunComment3(code, name_)
     End Sub
-    Private Sub Intes(ByVal f As String, ByVal x As String, ByVal a As String, ByVal b As String, ByVal ame As String)
+    Private Sub Intes(ByVal f As String, ByVal x As String, ByVal a As String, ByVal b As String, ByVal name_ As String)
         ' Only the exact strings "inf" and "-inf" count as infinite. Both ends infinite go to the
         ' Hermite rule, one infinite end to the Laguerre rule, and none to GaussInt.
         If a = "inf" Or a = "-inf" Then
             If b = "inf" Or b = "-inf" Then
-                GaussintHerimite(f, x, a, b, ame)
+                GaussintHerimite(f, x, a, b, name_)
                 Exit Sub
             End If
-            Gaussintlaguerre(f, x, a, b, ame)
+            Gaussintlaguerre(f, x, a, b, name_)
             Exit Sub
         End If
 
         If b = "inf" Or b = "-inf" Then
-            Gaussintlaguerre(f, x, a, b, ame)
+            Gaussintlaguerre(f, x, a, b, name_)
             Exit Sub
         End If
-        GaussInt(f, x, a, b, "500", ame)
+        GaussInt(f, x, a, b, "500", name_)
     End Sub
     Private Sub Gaussintlaguerre(ByVal f As String, ByVal x As String, ByVal inf As String, ByVal inf1 As String, ByVal name_ As String)
         Dim code As String

@@ -97,10 +97,10 @@ Partial Public Class FormNumber
 
     Private Sub Beta(ByVal a_ As String, ByVal b_ As String, ByVal x_ As String, ByVal name_ As String, ByVal IsType_ As Short)
         'IsType=1 表示前面有2个数变量,IsType=2 = F统计量,3 = 拉普拉斯分布
-        Dim a, b, x As Double
+        Dim a, b As Double
         Dim n As Integer
         Dim m1(0, 0) As Double
-        Dim m, i, j As Integer
+        Dim m, i As Integer
         Try
             a = CDbl(a_)
         Catch ex As Exception
@@ -287,7 +287,7 @@ Partial Public Class FormNumber
     Private Function BgRand(ByVal i As Integer) As String
         If i < 1 Then Return ""
         Dim random1 As New Random(My.Computer.Clock.TickCount)
-        Dim yc, str2 As String
+        Dim yc As String
         Dim j As Integer
         j = i : yc = ""
         i = 0
@@ -515,7 +515,7 @@ Partial Public Class FormNumber
     End Sub
 
     Private Sub ContextMenuStrip11_Opening(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles ContextMenuStrip11.Opening
-        Dim xi, file As String
+        Dim file As String
         file = Application.ExecutablePath
         ' Looks for the help folder next to the executable. It is checked again on every opening,
         ' so the count and the enabled state follow the folder as it is now.

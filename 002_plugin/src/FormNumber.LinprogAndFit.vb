@@ -26,8 +26,6 @@ Partial Public Class FormNumber
         Dim ret() As Double
         '求最小值函数
         Dim Isforward As Boolean = True
-        '用于判断参数合法性
-        Dim re As Exception
         '把A的行赋值到新矩阵的数组
         K = GetMathIndex(A)
         If K = -1 Then
@@ -159,7 +157,6 @@ Partial Public Class FormNumber
                 Isforward = True
             End If
         Catch ex As Exception
-            re = ex
             RichTextBox_math1.Text += vbCrLf & "错误的参数:" & IsMax
             Exit Sub
         End Try

@@ -11,13 +11,12 @@ Partial Public Class FormNumber
     ''' caller's value is untouched.
     ''' </summary>
     Private Sub 命令2补充(ByVal comment As String, ByVal context As String, ByVal name_ As String)
-        Dim temp As String = context
         Dim q As Integer
         ' Split breaks on every comma, including commas inside brackets, so an argument such as
         ' "max(a,b)" counts as two elements. Spaces are kept, so " pi" is not substituted below.
         ' An empty context still yields one element holding "". That is why a command typed with
         ' no arguments lands in the one-argument branches.
-        Dim temparray As String() = temp.Split(",")
+        Dim temparray As String() = context.Split(",")
         q = temparray.Length
         ' Only elements that are exactly "e" or "pi" are replaced, with 15-significant-digit text.
         ' An expression like "2*pi" or "e^x" is left for the called routine. Each element is

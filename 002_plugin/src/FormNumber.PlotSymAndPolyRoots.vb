@@ -9,10 +9,7 @@ Partial Public Class FormNumber
         '选择在此示例中讨论的示例代码是使用自定义函数模板进行绘图
         'f1=x^2 
         'f2=x^3
-        Dim commms As String = fs
-
-
-        Dim temps() As String = commms.Split(",") '第一个字符串
+        Dim temps() As String = fs.Split(",") '第一个字符串
         Dim small As Integer = temps.Length - 1 '表示存在的共几个
 
         Dim loc(small) As Integer '表示要绘制的函数所在的值
@@ -245,16 +242,16 @@ Partial Public Class FormNumber
         ReDim Ret(n, n)
 
         Dim i, j As Integer
-        Dim result As New Random
+        Dim rand As New Random
         For i = 0 To n
-            Ret(i, i) = result.NextDouble * MaxNumber
+            Ret(i, i) = rand.NextDouble * MaxNumber
 
             For j = 1 To h
                 Dim k As Integer = j + i
                 If k > n Then
                     Exit For
                 End If
-                Ret(i, k) = result.NextDouble * MaxNumber
+                Ret(i, k) = rand.NextDouble * MaxNumber
                 ' Mirroring each band entry keeps the matrix symmetric; values lie in [0,
                 ' MaxNumber).
                 Ret(k, i) = Ret(i, k)
@@ -273,12 +270,12 @@ Partial Public Class FormNumber
         ReDim Ret(n, n)
 
         Dim i, j As Integer
-        Dim result As New Random
+        Dim rand As New Random
         If isupper Then '生成上三角
             For i = 0 To n
                 For j = i To n
 
-                    Ret(i, j) = result.NextDouble * MaxNumber
+                    Ret(i, j) = rand.NextDouble * MaxNumber
 
                 Next
             Next
@@ -286,7 +283,7 @@ Partial Public Class FormNumber
             For i = 0 To n
                 For j = i To 0 Step -1
 
-                    Ret(i, j) = result.NextDouble * MaxNumber
+                    Ret(i, j) = rand.NextDouble * MaxNumber
 
                 Next
             Next
@@ -900,8 +897,7 @@ Partial Public Class FormNumber
             ReDim Preserve A(0, A_m - 1)
 
         End If
-        A_m = Math_Matrix_PolySturm(A, x)
-        Return A_m
+        Return Math_Matrix_PolySturm(A, x)
 
 
     End Function

@@ -374,8 +374,7 @@ Partial Public Class FormNumber
         ' Subtracting x from g gives back f, so the second returned value is the residual f(root).
         sc1 += "x1_=" + f + "-" + x + vbCrLf
         sc1 += "Return tempx_.tostring+"" ""+x1_.tostring" + vbCrLf + "End function"
-        sc1 = RunCode(sc1)
-        Return sc1
+        Return RunCode(sc1)
     End Function
     Private Function Root(ByVal f As String, ByVal x As String, ByVal x0 As String, ByVal erro As String, ByVal n As String, ByVal retname As String) As Boolean
         Dim sc1 As String
@@ -443,8 +442,7 @@ Partial Public Class FormNumber
         sc1 += "fy_=" + f + vbCrLf
         sc1 += "return retx_.tostring+"" ""+fy_.tostring" + vbCrLf
         sc1 += "end function"
-        sc1 = RunCode(sc1)
-        Return sc1
+        Return RunCode(sc1)
     End Function
     ''' <summary>
     ''' Applies the named function to every element of a stored matrix, pi, e or a numeric literal,
@@ -452,7 +450,7 @@ Partial Public Class FormNumber
     ''' operand; in that case nothing is stored.
     ''' </summary>
     Private Function MathCalculate(ByVal comment As String, ByVal a As String, ByVal name_ As String) As Boolean
-        Dim index_, i, j, m As Integer
+        Dim index_, i, j As Integer
         Dim b(,) As Double = New Double(0, 0) {}
         Dim n As Integer = 1
         index_ = GetMathIndex(a)

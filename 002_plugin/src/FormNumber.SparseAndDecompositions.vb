@@ -9,8 +9,8 @@ Partial Public Class FormNumber
     ''' </summary>
     Private Sub Spline3(ByVal x As String, ByVal y As String, ByVal y_StartDiff As String, ByVal y_EndDiff As String, ByVal valse As String, ByVal name_ As String)
         'x,y为第一个矩阵的数据
-        Dim i, x_K, m, n, Ntype As Integer, xi1(0) As Double, eddi(0, 0) As Double, rp(0, 0) As Double
-        Dim xi(0, 0) As Double, eddi1 As Double, ff1(,) As Double, k2 As Double
+        Dim i, x_K, m, n, row As Integer, xi1(0) As Double, yi(0, 0) As Double, rp(0, 0) As Double
+        Dim xi(0, 0) As Double, dyn As Double, ff1(,) As Double, dy0 As Double
         i = GetMathIndex(x)
         If i = -1 Then
             RichTextBox_math1.Text += vbCrLf & "无法识别的矩阵变量:" & x
@@ -26,9 +26,9 @@ Partial Public Class FormNumber
         ReDim xi(rp.Length - 1, 0)
         x_K = 0
         ' Flattens x row by row into a one-column array, so [[1,2,3],[4,5,6]] becomes 1..6.
-        For Ntype = 0 To m
+        For row = 0 To m
             For i = 0 To n
-                xi(x_K, 0) = rp(Ntype, i)
+                xi(x_K, 0) = rp(row, i)
                 x_K += 1
             Next
         Next
@@ -44,11 +44,11 @@ Partial Public Class FormNumber
             RichTextBox_math1.Text += vbCrLf & "矩阵变量维数不一致:" & x & "、" & y
             Exit Sub
         End If
-        ReDim eddi((xi.Length - 1), 0)
+        ReDim yi((xi.Length - 1), 0)
         x_K = 0
-        For Ntype = 0 To m
+        For row = 0 To m
             For i = 0 To n
-                eddi(x_K, 0) = rp(Ntype, i)
+                yi(x_K, 0) = rp(row, i)
                 x_K += 1
             Next
         Next
@@ -58,7 +58,7 @@ Partial Public Class FormNumber
             ' A plain number is accepted here instead of a variable name. Text that does not
             ' convert to Double throws, and it is reported as a bad derivative.
             Try
-                k2 = y_StartDiff
+                dy0 = y_StartDiff
             Catch ex As Exception
                 RichTextBox_math1.Text += vbCrLf & "错误的导数数值:" & y_StartDiff
                 Exit Sub
@@ -70,13 +70,13 @@ Partial Public Class FormNumber
                 RichTextBox_math1.Text += vbCrLf & "错误的导数数值:" & y_StartDiff & ",当其为矩阵变量时只能由一个数据."
                 Exit Sub
             End If
-            k2 = rp(0, 0)
+            dy0 = rp(0, 0)
         End If
 
         i = GetMathIndex(y_EndDiff)
         If i = -1 Then
             Try
-                eddi1 = y_EndDiff
+                dyn = y_EndDiff
             Catch ex As Exception
                 RichTextBox_math1.Text += vbCrLf & "错误的导数数值:" & y_EndDiff
                 Exit Sub
@@ -87,7 +87,7 @@ Partial Public Class FormNumber
                 RichTextBox_math1.Text += vbCrLf & "错误的导数数值:" & y_EndDiff & ",当其为矩阵变量时只能由一个数据."
                 Exit Sub
             End If
-            eddi1 = rp(0, 0)
+            dyn = rp(0, 0)
         End If
 
         i = GetMathIndex(valse)
@@ -108,9 +108,9 @@ Partial Public Class FormNumber
             m = m - 1
             x_K = 0
             ReDim xi1(rp.Length - 1)
-            For Ntype = 0 To m
+            For row = 0 To m
                 For i = 0 To n
-                    xi1(x_K) = rp(Ntype, i)
+                    xi1(x_K) = rp(row, i)
                     x_K += 1
                 Next
             Next
@@ -118,12 +118,12 @@ Partial Public Class FormNumber
         ReDim ff1(0, 0)
 
         ' The spline results come back in column 0 of ff1, in the same row-by-row order as xi1.
-        If Math_Matrix_Spline3(xi, eddi, k2, eddi1, xi.Length, xi1, ff1) Then
+        If Math_Matrix_Spline3(xi, yi, dy0, dyn, xi.Length, xi1, ff1) Then
             ReDim rp(m, n)
             x_K = 0
-            For Ntype = 0 To m
+            For row = 0 To m
                 For i = 0 To n
-                    rp(Ntype, i) = ff1(x_K, 0)
+                    rp(row, i) = ff1(x_K, 0)
                     x_K += 1
                 Next
             Next

@@ -75,12 +75,11 @@ Top:        L = SymIndex(name_)
             RichTextBox_math1.Text &= vbNewLine & name_ & " =" & vbNewLine & """" & x & """"
         Else
             x = RegReplace(x, "\b" & x1 & "\b", value)
-            Dim x2 As String = x
             Dim x3 As Double
             Dim y3 As Double
             ' A failed evaluation falls back to the string branch above rather than reporting an
             ' error.
-            If Not PluralRunMain(x2, x3, y3) Then GoTo Top
+            If Not PluralRunMain(x, x3, y3) Then GoTo Top
             L = MathIndex(name_)
 
             Dim k(0, 0) As Double

@@ -155,11 +155,9 @@ Partial Public Class FormNumber
             ' Any compile error or runtime exception gives "". Callers treat "" as failure, so a
             ' Main that legitimately returns "" looks the same as an error.
             If cr.Errors.HasErrors Then Return ""
-            a = ""
             Dim ass = cr.CompiledAssembly    '加载程序集
 
-            a = CStr(ass.GetType("Test").GetMethod("Main").Invoke(Nothing, Nothing))
-            Return a
+            Return CStr(ass.GetType("Test").GetMethod("Main").Invoke(Nothing, Nothing))
         Catch ex As Exception
             Return ""   '出错误处理
         End Try
@@ -311,9 +309,7 @@ Partial Public Class FormNumber
         End If
 
         r &= "Return st_" & vbCrLf & "End Function"   '代码结尾
-        ret = RunCode(r)
-
-        Return ret
+        Return RunCode(r)
 
     End Function
 
