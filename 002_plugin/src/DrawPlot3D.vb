@@ -368,7 +368,7 @@ Public Class DrawPlot3D
         f.Button1.Visible = False
         f.Text = "请输入要显示的文本"
         f.Button2.Text = "确定"
-        f.findTxe = d.X.ToString & "," & d.Y.ToString
+        f.findText = d.X.ToString & "," & d.Y.ToString
         f.rich = Me  '把值输入到这其中
         f.Show()
     End Sub

@@ -1,31 +1,31 @@
 Public Class FormFind
     ''' <summary>
-    ''' The caller sets rich and findTxe before showing the form: rich is the RichTextBox to
-    ''' search, or a DrawPlot3D that gets the typed text at the point "x,y" held in findTxe.
+    ''' The caller sets rich and findText before showing the form: rich is the RichTextBox to
+    ''' search, or a DrawPlot3D that gets the typed text at the point "x,y" held in findText.
     ''' </summary>
     Public rich As Object
-    Public findTxe As String
+    Public findText As String
     ''' <summary>
     ''' 1-based position of the last match, as InStr returns; 0 before any search.
     ''' </summary>
     Dim index As Integer = 0
 
     Private Sub FormFind_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Me.TextBox1.Text = findTxe.Trim
+        Me.TextBox1.Text = findText.Trim
     End Sub
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         ' Starting one past the last match skips it; with nothing after it, the search wraps to
         ' the start.
         Dim start As Integer = index + 1
         ' Both sides are lowercased, so matching ignores case.
-        Me.findTxe = Trim(TextBox1.Text).ToLower
-        If findTxe = "" Then
+        Me.findText = Trim(TextBox1.Text).ToLower
+        If findText = "" Then
             MessageBox.Show("查找的文本不能为空", "出错", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End If
-        start = InStr(start, rich.Text.ToLower, findTxe) '从当前光标的下一个开始 查找
+        start = InStr(start, rich.Text.ToLower, findText) '从当前光标的下一个开始 查找
         If start = 0 Then
-            start = InStr(rich.Text.ToLower, findTxe)
+            start = InStr(rich.Text.ToLower, findText)
             If start = 0 Then
                 MessageBox.Show("没有找到搜索的文本", "失败", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Sub
@@ -34,7 +34,7 @@ Public Class FormFind
         index = start
         ' InStr is 1-based, SelectionStart 0-based.
         rich.SelectionStart = start - 1
-        rich.SelectionLength = findTxe.Length
+        rich.SelectionLength = findText.Length
         rich.Focus()
     End Sub
 
@@ -45,11 +45,11 @@ Public Class FormFind
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
-        If TypeOf rich Is DrawPlot3D Then rich.DrawText(findTxe, TextBox1.Text) : Close() : Exit Sub
+        If TypeOf rich Is DrawPlot3D Then rich.DrawText(findText, TextBox1.Text) : Close() : Exit Sub
         Dim start As Integer = index - 1
-        Me.findTxe = Trim(TextBox1.Text).ToLower
+        Me.findText = Trim(TextBox1.Text).ToLower
 
-        If findTxe = "" Then
+        If findText = "" Then
             MessageBox.Show("查找的文本不能为空", "出错", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End If
@@ -61,10 +61,10 @@ Public Class FormFind
 
         ' Only a match lying wholly in the first start characters counts; last match at 10
         ' searches characters 1 to 9.
-        start = InStrRev(Mid(rich.Text, 1, start).ToLower, findTxe) '从0——start查找
+        start = InStrRev(Mid(rich.Text, 1, start).ToLower, findText) '从0——start查找
 
         If start = 0 Then
-            start = InStrRev(rich.Text.ToLower, findTxe)
+            start = InStrRev(rich.Text.ToLower, findText)
             If start = 0 Then
                 MessageBox.Show("没有找到搜索的文本", "失败", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Sub
@@ -72,7 +72,7 @@ Public Class FormFind
         End If
         index = start
         rich.SelectionStart = start - 1
-        rich.SelectionLength = findTxe.Length
+        rich.SelectionLength = findText.Length
         rich.Focus()
     End Sub
 

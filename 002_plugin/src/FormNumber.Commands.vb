@@ -267,7 +267,7 @@ Partial Public Class FormNumber
                     Dim bj As Boolean
                     ' The exponent is 1 here; sum(a, p) passes p instead. bj comes back False on
                     ' failure.
-                    T1(0, 0) = sun(M1, Math1(Mi).m, 1, bj)
+                    T1(0, 0) = Sum(M1, Math1(Mi).m, 1, bj)
                     If bj = False Then
                         RichTextBox_math1.Text &= vbNewLine & "矩阵元素有负数，不能进行开偶数次方。"
                         RichTextBox_math1.SelectionStart = RichTextBox_math1.TextLength
@@ -1064,7 +1064,7 @@ Partial Public Class FormNumber
                     H1index = Math1(Mi).m
                     ' A negative return means failure. eigtors also prints the returned value as
                     ' the error.
-                    maosp = Math_Matrinx_GetEigTor(M1, H1index, maosp, 12, False, T1)
+                    maosp = Math_Matrix_GetEigTor(M1, H1index, maosp, 12, False, T1)
                     If maosp < 0 Then
                         RichTextBox_math1.Text &= vbNewLine & "非方阵不能进行奇异值带入"
                         RichTextBox_math1.SelectionStart = RichTextBox_math1.TextLength
@@ -1072,7 +1072,7 @@ Partial Public Class FormNumber
                     End If
                 ElseIf ansname = "eigtors" Then
                     H1index = Math1(Mi).m
-                    maosp = Math_Matrinx_GetEigTor(M1, H1index, maosp, 12, True, T1)
+                    maosp = Math_Matrix_GetEigTor(M1, H1index, maosp, 12, True, T1)
                     If maosp < 0 Then
                         RichTextBox_math1.Text &= vbNewLine & "非方阵不能进行奇异值带入"
                         RichTextBox_math1.SelectionStart = RichTextBox_math1.TextLength
@@ -1109,7 +1109,7 @@ Partial Public Class FormNumber
                     Sort(M1, H1index, isbig, T1)
                 ElseIf ansname = "sum" Then
                     Dim IsSuccess As Boolean
-                    T1(0, 0) = sun(M1, Math1(Mi).m, maosp, IsSuccess)
+                    T1(0, 0) = Sum(M1, Math1(Mi).m, maosp, IsSuccess)
                     If IsSuccess = False Then
                         RichTextBox_math1.Text &= vbNewLine & "矩阵元素有负数，不能进行开偶数次方。"
                         RichTextBox_math1.SelectionStart = RichTextBox_math1.TextLength
@@ -1380,7 +1380,7 @@ Partial Public Class FormNumber
                             H1index = Math1(ABCindex(0)).m
                             ' B(0) is reused for the return value, and a negative value means
                             ' failure.
-                            B(0) = Math_Matrinx_GetEigTor(M1, H1index, B(1), CShort(B(2)), False, T1)
+                            B(0) = Math_Matrix_GetEigTor(M1, H1index, B(1), CShort(B(2)), False, T1)
                             If B(0) < 0 Then
                                 RichTextBox_math1.Text &= vbNewLine & "计算出错，请检查矩阵是否为方阵"
                                 RichTextBox_math1.SelectionStart = RichTextBox_math1.TextLength
@@ -1388,7 +1388,7 @@ Partial Public Class FormNumber
                             End If
                         ElseIf ansname = "eigtors" Then
                             H1index = Math1(ABCindex(0)).m
-                            B(0) = Math_Matrinx_GetEigTor(M1, H1index, B(1), CShort(B(2)), True, T1)
+                            B(0) = Math_Matrix_GetEigTor(M1, H1index, B(1), CShort(B(2)), True, T1)
                             If B(0) < 0 Then
                                 RichTextBox_math1.Text &= vbNewLine & "计算出错，请检查矩阵是否为方阵"
                                 RichTextBox_math1.SelectionStart = RichTextBox_math1.TextLength

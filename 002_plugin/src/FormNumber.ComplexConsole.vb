@@ -684,7 +684,7 @@ Label_display:  RichTextBox_express.SelectionStart = RichTextBox_express.TextLen
     Private Sub ToolStripMenuItem9_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem9.Click
         Dim Dialog As New FormFind
         Dialog.rich = RichTextBox_math1
-        Dialog.findTxe = Dialog.rich.SelectedText
+        Dialog.findText = Dialog.rich.SelectedText
         Dialog.Show()
     End Sub
 

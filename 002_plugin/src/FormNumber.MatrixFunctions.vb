@@ -635,10 +635,10 @@ Partial Public Class FormNumber
         Return f(Number - 1)
     End Function
     ''' <summary>
-    ''' Sums every element raised to number, and IsScu reports whether the sum is a number. [1 2]
+    ''' Sums every element raised to number, and IsSuccess reports whether the sum is a number. [1 2]
     ''' with number 2 gives 5.
     ''' </summary>
-    Private Function sun(ByVal K(,) As Double, ByVal m1 As Short, ByVal number As Double, ByRef IsScu As Boolean) As Double
+    Private Function Sum(ByVal K(,) As Double, ByVal m1 As Short, ByVal number As Double, ByRef IsSuccess As Boolean) As Double
         Dim i As Short, j As Short, m As Short = K.Length / m1, t As Double = 0
         Try
             For i = 0 To m1 - 1
@@ -648,10 +648,10 @@ Partial Public Class FormNumber
             Next i
             ' NaN, such as a negative element raised to a fractional power, reports failure. An
             ' infinite sum still reports success.
-            If Double.IsNaN(t) Then IsScu = False : Return t
-            IsScu = True
+            If Double.IsNaN(t) Then IsSuccess = False : Return t
+            IsSuccess = True
         Catch Ex As Exception
-            IsScu = False
+            IsSuccess = False
         End Try
         Return t
     End Function

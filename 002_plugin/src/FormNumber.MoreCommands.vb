@@ -803,7 +803,7 @@ Partial Public Class FormNumber
             End If
         ElseIf comment = "help" Then
             If temparray.Length = 1 Then
-                Helpommant(temparray(0))
+                HelpCommand(temparray(0))
             Else
                 RichTextBox_math1.Text += vbCrLf + "help命令只接受1个参数"
             End If

@@ -208,7 +208,7 @@ Partial Public Class FormNumber
     ''' 显示help信息
     ''' </summary>
     ''' <param name="name_">命令名称</param>
-    Private Sub Helpommant(ByVal name_ As String)
+    Private Sub HelpCommand(ByVal name_ As String)
         Dim path, path2 As String
         path = Application.ExecutablePath
         path2 = My.Computer.FileSystem.GetFileInfo(path).DirectoryName & IO.Path.DirectorySeparatorChar & "Calculator_Data" & IO.Path.DirectorySeparatorChar

@@ -287,7 +287,7 @@ Module Module_Math_Decompose
 
     ''' <summary>求特征值lambda对应的特征向量x(m行1列): 取A-lambda*I最小奇异值的右奇异向量.
     ''' unit为True时x为单位向量, 否则最大分量为1. 返回误差max|Ax-lambda*x|, 非方阵返回-1.</summary>
-    Function Math_Matrinx_GetEigTor(ByVal a(,) As Double, ByVal m As Integer, ByVal lambda As Double, ByVal digits As Short, ByVal unit As Boolean, ByRef x(,) As Double) As Double
+    Function Math_Matrix_GetEigTor(ByVal a(,) As Double, ByVal m As Integer, ByVal lambda As Double, ByVal digits As Short, ByVal unit As Boolean, ByRef x(,) As Double) As Double
         If m * m <> a.Length Then Return -1
         Dim b(,) As Double = a.Clone, U(,), S(,), V(,) As Double, mU, ms, mv As Short, i, j, k As Integer, c, r As Double
         For i = 0 To m - 1 : b(i, i) -= lambda : Next
