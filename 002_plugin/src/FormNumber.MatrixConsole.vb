@@ -35,7 +35,7 @@ Partial Public Class FormNumber
         If ks.StartsWith("+") Then ks = Mid(ks, 2, ks.Length - 1)
 
         j = SymIndex(name_)
-        SymsMath(1, j) = ks : RichTextBox_math1.Text += (vbCrLf + name_ + "=" + vbCrLf + ChrW(34) + ks + ChrW(34))
+        SymsMath(1, j) = ks : RichTextBox_math1.Text += (vbCrLf + name_ + "=" + vbCrLf + ControlChars.Quote + ks + ControlChars.Quote)
         RichTextBox_math1.SelectionStart = RichTextBox_math1.TextLength
     End Sub
     ''' <summary>
@@ -157,7 +157,7 @@ Partial Public Class FormNumber
         End If
 
         f2 = PolyShow(ret, i) : i = SymIndex(Name_) : SymsMath(1, i) = f2
-        RichTextBox_math1.Text += (vbCrLf + Name_ + "=" + vbCrLf + ChrW(34) + f2 + ChrW(34))
+        RichTextBox_math1.Text += (vbCrLf + Name_ + "=" + vbCrLf + ControlChars.Quote + f2 + ControlChars.Quote)
     End Sub
     Private Sub die(ByVal name_ As String)
         Dim i, k As Integer
@@ -240,7 +240,7 @@ Partial Public Class FormNumber
                 End If
             ElseIf cmd__.EndsWith("]") Then
                 获得矩阵(cmd__)
-            ElseIf cmd__.EndsWith(ChrW(34)) Then
+            ElseIf cmd__.EndsWith(ControlChars.Quote) Then
                 创建符号变量(cmd__)
             ElseIf cmd__.EndsWith(")") Then
                 i = InStrRev(cmd__, vbLf)
@@ -301,7 +301,7 @@ Partial Public Class FormNumber
         If j < 1 Or j = temp.Length - 1 Then Exit Sub
         Dim name As String = Mid(temp, 1, j).Trim : temp = Mid(temp, j + 2, temp.Length - j - 1)
         ' The stored expression has its spaces removed, while the echo keeps them.
-        j = SymIndex(name) : SymsMath(1, j) = temp.Replace(" ", "") : RichTextBox_math1.Text += (vbCrLf + name + "=" + vbCrLf + ChrW(34) + temp + ChrW(34) + vbCrLf)
+        j = SymIndex(name) : SymsMath(1, j) = temp.Replace(" ", "") : RichTextBox_math1.Text += (vbCrLf + name + "=" + vbCrLf + ControlChars.Quote + temp + ControlChars.Quote + vbCrLf)
         RichTextBox_math1.SelectionStart = RichTextBox_math1.TextLength
     End Sub
     Private Sub GammaP(ByVal a As String, ByVal b As String, ByVal value As String, ByVal name_ As String)
@@ -442,7 +442,7 @@ Partial Public Class FormNumber
                 ReDim k2(0, 0)
                 If hh > -1 Then
                     name = SymsMath(1, hh) : i = SymIndex(name1) : SymsMath(1, i) = name
-                    RichTextBox_math1.Text += (vbCrLf + name1 + "=" + vbCrLf + ChrW(34) + name + ChrW(34))
+                    RichTextBox_math1.Text += (vbCrLf + name1 + "=" + vbCrLf + ControlChars.Quote + name + ControlChars.Quote)
                     RichTextBox_math1.SelectionStart = RichTextBox_math1.TextLength : Exit Sub
                 End If
                 hh = GetMathIndex(name)
